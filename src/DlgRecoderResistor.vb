@@ -7,9 +7,9 @@ Public Class DlgRecoderResistor
     Private Const ROW_HI As Integer = 21      ' 高さ通常行
     Private Const SBAR_HI As Integer = 17     ' スクロールバー幅
     ' テキストボックスセル書式
-    Private Const dgaL = DataGridViewContentAlignment.MiddleLeft
-    Private Const dgaR = DataGridViewContentAlignment.MiddleRight
-    Private Const dgaC = DataGridViewContentAlignment.MiddleCenter
+    Private Const dgaL As DataGridViewContentAlignment = DataGridViewContentAlignment.MiddleLeft
+    Private Const dgaR As DataGridViewContentAlignment = DataGridViewContentAlignment.MiddleRight
+    Private Const dgaC As DataGridViewContentAlignment = DataGridViewContentAlignment.MiddleCenter
 
     ''
     '' 一覧表

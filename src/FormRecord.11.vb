@@ -147,6 +147,7 @@ Partial Public Class FormRecord
         ' OK reopens the preview with the options and page setup changed in the dialog. Yes prints
         ' directly, and any other result ends without printing.
         ParentForm.Enabled = True
+        CType(Me.ParentForm, FormMain).previewMode = False
         fLink.prt = PublicDefine.wkPrintOpt
         PageSet = PublicDefine.wkPageSet
         Select Case DirectCast(sender, DlgPreview).DialogResult
@@ -166,6 +167,7 @@ Partial Public Class FormRecord
     Private Sub DlgInstPreview_Closed(ByVal sender As Object, ByVal e As EventArgs)
         ' Same pattern as DlgPreview_Closed, for the instant-value print.
         ParentForm.Enabled = True
+        CType(Me.ParentForm, FormMain).previewMode = False
         fLink.prt = PublicDefine.wkPrintOpt
         PageSet = PublicDefine.wkPageSet
         Select Case DirectCast(sender, DlgPreview).DialogResult
@@ -185,6 +187,7 @@ Partial Public Class FormRecord
     '****************************************
     Private Sub DlgReportPreview_Closed(ByVal sender As Object, ByVal e As EventArgs)
         ParentForm.Enabled = True
+        CType(Me.ParentForm, FormMain).previewMode = False
         fLink.prt = PublicDefine.wkPrintOpt
         PageSet = PublicDefine.wkPageSet
         Select Case DirectCast(sender, DlgPreview).DialogResult
@@ -205,6 +208,7 @@ Partial Public Class FormRecord
     '****************************************
     Private Sub DlgMaxMinAvePreview_Closed(ByVal sender As Object, ByVal e As EventArgs)
         ParentForm.Enabled = True
+        CType(Me.ParentForm, FormMain).previewMode = False
         fLink.prt = PublicDefine.wkPrintOpt
         PageSet = PublicDefine.wkPageSet
         Select Case DirectCast(sender, DlgPreview).DialogResult
@@ -225,6 +229,7 @@ Partial Public Class FormRecord
     '****************************************
     Private Sub DlgSecLogPreview_Closed(ByVal sender As Object, ByVal e As EventArgs)
         ParentForm.Enabled = True
+        CType(Me.ParentForm, FormMain).previewMode = False
         fLink.prt = PublicDefine.wkPrintOpt
         PageSet = PublicDefine.wkPageSet
         Select Case DirectCast(sender, DlgPreview).DialogResult

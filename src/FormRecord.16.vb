@@ -330,9 +330,6 @@ Partial Public Class FormRecord
 
         Return (pageCount)
     End Function
-    Private Sub DlgSecLogPreview_Closed(ByVal sender As Object, ByVal e As EventArgs)
-        CType(Me.ParentForm, FormMain).previewMode = False
-    End Sub
 #End Region
 
 #Region "セキュリティーログの制御処理"

@@ -770,7 +770,7 @@ Partial Public Class FormRecord
         ' is never above the new maximum.
         If xno = -1 Then
             Select Case Me.zoomY
-                Case Is = 0.1
+                Case Is = 0.1F
                     yno = 18
                 Case 0.25
                     yno = 5 * 3

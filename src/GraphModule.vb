@@ -1,3 +1,4 @@
+Imports Microsoft.VisualBasic.DateAndTime
 Imports System.Drawing.Printing
 
 Module GraphModule

@@ -38,5 +38,56 @@ Module PublicDefine
     '時刻テーブル
     Public FMT_DATE() As String
     Public FMT_TIME As String
+    '表示テーブル(メッセージファイルから読込)
+    Public SignTable() As String
+    Public SignStsTable() As String
+    Public SignPrintTable() As String
+    Public SignRecTable() As String
+    Public FilterSignTable() As String
+    Public SecLogTable() As String
+    Public RecListTable() As String
+    Public RecTable() As String
+    Public RecTable2() As String
+    Public EvtTable() As String
+    Public AlmTable() As String
+    Public CycTable() As String
+    Public SeetTable() As String
+    Public ColorTbl() As stColorTbl
+    '設定ファイル
+    Public FXML_SETING As String = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "setting.xml")
+    Public gSetup(7) As stSetup
+    Public fdaDirectory As String = ""
+    Public SecVis() As String
+    Public SecSelectDirectory As String = ""
+    '印刷・スケール設定の受け渡し
+    Public wkPageSet As System.Drawing.Printing.PageSettings
+    Public wkPrintOpt As stPrintOpt
+    Public wkLink As New stLinkData(1, 1)
+
+    Public Structure stColorTbl
+        Dim bgcl As Color
+        Dim fgcl As Color
+        Dim cname As String
+    End Structure
+
+    Public Enum Chattr_Status
+        ST_NON = 0
+    End Enum
+    Public Enum GrpItem_Type
+        GI_NORMAL = 0
+    End Enum
+    Public Enum eEvtTyp
+        EVT_ALM = 0
+        EVT_OPR = 2
+    End Enum
+    Public Enum eGeneral
+        LINK = 2
+    End Enum
+    Public Structure stDataRecType
+        Public Enum eFilTyp
+            File_Trd = 1
+        End Enum
+        Dim typ As eFilTyp
+    End Structure
 #End Region
 End Module

@@ -1032,4 +1032,16 @@ Module PublicModule
             e.Handled = True
         End If
     End Sub
+
+    ''' <summary>
+    ''' ファイルにアクセス権を追加する(ACLの無い環境では何もしない)
+    ''' </summary>
+    Public Sub AddFileSecurity(ByVal fileName As String, ByVal account As String, ByVal rights As System.Security.AccessControl.FileSystemRights, ByVal controlType As System.Security.AccessControl.AccessControlType)
+        Try
+            Dim fSecurity As System.Security.AccessControl.FileSecurity = File.GetAccessControl(fileName)
+            fSecurity.AddAccessRule(New System.Security.AccessControl.FileSystemAccessRule(account, rights, controlType))
+            File.SetAccessControl(fileName, fSecurity)
+        Catch ex As PlatformNotSupportedException
+        End Try
+    End Sub
 End Module
