@@ -134,11 +134,15 @@ Public Class FormMain
     Private Sub MenuFilePro_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuFilePro.Click
         Dim frm As FormRecord = ActiveRecord()
         If frm Is Nothing Then Return
-        If frm.CheckPrintReport() = 2 Then
-            MsgBoxEx(Me, frm.PrintReportMaxMin(), MsgBoxStyle.Information)
-        Else
-            frm.PrintReport(1)
-        End If
+        '最大・最小記録のチャンネルは日報・月報に印字しない
+        Select Case frm.CheckPrintReport()
+            Case 1
+                If MsgBoxEx(Me, frm.PrintReportMaxMin() & GetXmlMsg(gCulture, "report", 0), MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation) <> DialogResult.OK Then Return
+            Case 2
+                MsgBoxEx(Me, frm.PrintReportMaxMin() & GetXmlMsg(gCulture, "report", 1), MsgBoxStyle.Exclamation)
+                Return
+        End Select
+        frm.PrintReport(1)
     End Sub
 
     Private Sub MenuFileInst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuFileInst.Click

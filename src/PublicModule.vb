@@ -612,7 +612,7 @@ Module PublicModule
             .SortMode = DataGridViewColumnSortMode.NotSortable
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             .DefaultCellStyle.Alignment = dga
-            .Width = AutoScaleCalWidth(wid, staticASFactor)
+            .Width = Math.Max(.MinimumWidth, AutoScaleCalWidth(wid, staticASFactor))
         End With
 
         dgvex.Columns.Add(nwcol)
@@ -632,7 +632,7 @@ Module PublicModule
             .SortMode = DataGridViewColumnSortMode.NotSortable
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             .DefaultCellStyle.Alignment = dga
-            .Width = DlgAutoScaleCalWidth(wid, myForm, staticASFactor)
+            .Width = Math.Max(.MinimumWidth, DlgAutoScaleCalWidth(wid, myForm, staticASFactor))
         End With
 
         dgvex.Columns.Add(nwcol)
@@ -662,7 +662,7 @@ Module PublicModule
             .SortMode = DataGridViewColumnSortMode.NotSortable
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             .DefaultCellStyle.Alignment = dga
-            .Width = AutoScaleCalWidth(wid, staticASFactor)
+            .Width = Math.Max(.MinimumWidth, AutoScaleCalWidth(wid, staticASFactor))
         End With
 
         dgvex.Columns.Add(btcl)
@@ -682,7 +682,7 @@ Module PublicModule
             .SortMode = DataGridViewColumnSortMode.NotSortable
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             .DefaultCellStyle.Alignment = dga
-            .Width = DlgAutoScaleCalWidth(wid, myForm, staticASFactor)
+            .Width = Math.Max(.MinimumWidth, DlgAutoScaleCalWidth(wid, myForm, staticASFactor))
         End With
 
         dgvex.Columns.Add(btcl)
