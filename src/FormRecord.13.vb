@@ -551,7 +551,7 @@ Partial Public Class FormRecord
                                 ' Values are left-aligned in their cell, while headers are
                                 ' centred. Index 0 of dat is drawn first, and for typ 1 index 1 is
                                 ' the minimum column.
-                                title = ChDatCnvDigi(fDispRec(i).dat(.ridx, 0), .dpt, fLink.ch(0))
+                                title = ChDatCnvDigi(fDispRec(i).dat(.ridx, 0), .dpt, fLink.ch(chno1st))
                                 y += (COL_SPAN * 2)
                                 dx = y
                                 g.DrawString(title, bigfont, Brushes.Black, dx, x)
@@ -570,7 +570,7 @@ Partial Public Class FormRecord
                             End If
 
                             If .typ = 1 Then '(最小)
-                                title = ChDatCnvDigi(fDispRec(i).dat(.ridx, 1), .dpt, fLink.ch(0))
+                                title = ChDatCnvDigi(fDispRec(i).dat(.ridx, 1), .dpt, fLink.ch(chno1st))
                                 y += (COL_SPAN * 2)
                                 dx = y
                                 g.DrawString(title, bigfont, Brushes.Black, dx, x)

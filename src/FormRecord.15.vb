@@ -539,7 +539,7 @@ Partial Public Class FormRecord
                                                                 ' number are averaged. Values that ChDatCnvDigi
                                                                 ' renders as non-numeric text are left out of both
                                                                 ' the sum and the count.
-                                                                If Double.TryParse(ChDatCnvDigi(fDispRec(recIdx).dat(.ridx, 0), .dpt, fLink.ch(0)), dpt2) = True Then
+                                                                If Double.TryParse(ChDatCnvDigi(fDispRec(recIdx).dat(.ridx, 0), .dpt, fLink.ch(chx_num)), dpt2) = True Then
                                                                     ' The sum is a Long so that many Short readings
                                                                     ' cannot overflow it.
                                                                     accDat = accDat + fDispRec(recIdx).dat(.ridx, 0)
@@ -555,7 +555,7 @@ Partial Public Class FormRecord
                                                 Select Case k
                                                     Case 0  '最大
                                                         If maxCnt = 1 Then
-                                                            tim = ChDatCnvDigi(maxDat, .dpt, fLink.ch(0))
+                                                            tim = ChDatCnvDigi(maxDat, .dpt, fLink.ch(chx_num))
                                                         Else
                                                             tim = ""
                                                         End If
@@ -564,7 +564,7 @@ Partial Public Class FormRecord
                                                             ' CShort rounds half to even: readings 10 and 13
                                                             ' average 11.5 and print as 12, while 10 and 11
                                                             ' average 10.5 and print as 10.
-                                                            tim = ChDatCnvDigi(CShort(accDat / accCnt), .dpt, fLink.ch(0))
+                                                            tim = ChDatCnvDigi(CShort(accDat / accCnt), .dpt, fLink.ch(chx_num))
                                                         Else
                                                             tim = ""
                                                         End If
@@ -603,7 +603,7 @@ Partial Public Class FormRecord
                                                                         monMaxCnt = 1
                                                                     End If
                                                                 Case 1  '平均
-                                                                    If Double.TryParse(ChDatCnvDigi(fDispRec(recIdx).dat(.ridx, 0), .dpt, fLink.ch(0)), dpt2) = True Then
+                                                                    If Double.TryParse(ChDatCnvDigi(fDispRec(recIdx).dat(.ridx, 0), .dpt, fLink.ch(chx_num)), dpt2) = True Then
                                                                         monAcc = monAcc + fDispRec(recIdx).dat(.ridx, 0)
                                                                         monCnt = monCnt + 1
                                                                     End If
@@ -623,13 +623,13 @@ Partial Public Class FormRecord
                                                 Select Case k
                                                     Case 0  '最大
                                                         If monMaxCnt = 1 Then
-                                                            tim = ChDatCnvDigi(monMax, .dpt, fLink.ch(0))
+                                                            tim = ChDatCnvDigi(monMax, .dpt, fLink.ch(chx_num))
                                                         Else
                                                             tim = ""
                                                         End If
                                                     Case 1  '平均
                                                         If monCnt <> 0 Then
-                                                            tim = ChDatCnvDigi(CShort(monAcc / monCnt), .dpt, fLink.ch(0))
+                                                            tim = ChDatCnvDigi(CShort(monAcc / monCnt), .dpt, fLink.ch(chx_num))
                                                         Else
                                                             tim = ""
                                                         End If
@@ -671,7 +671,7 @@ Partial Public Class FormRecord
                                                 Next
                                                 With fLink.ch(chx_num)
                                                     If minCnt = 1 Then
-                                                        tim = ChDatCnvDigi(minDat, .dpt, fLink.ch(0))
+                                                        tim = ChDatCnvDigi(minDat, .dpt, fLink.ch(chx_num))
                                                     Else
                                                         tim = ""
                                                     End If
@@ -707,7 +707,7 @@ Partial Public Class FormRecord
                                                 Next
                                                 With fLink.ch(chx_num)
                                                     If minCnt = 1 Then
-                                                        tim = ChDatCnvDigi(minDat, .dpt, fLink.ch(0))
+                                                        tim = ChDatCnvDigi(minDat, .dpt, fLink.ch(chx_num))
                                                     Else
                                                         tim = ""
                                                     End If
@@ -808,7 +808,7 @@ Partial Public Class FormRecord
                                                                 maxCnt = 1
                                                             End If
                                                         Case 1  '平均
-                                                            If Double.TryParse(ChDatCnvDigi(fDispRec(recIdx).dat(.ridx, 0), .dpt, fLink.ch(0)), dpt2) = True Then
+                                                            If Double.TryParse(ChDatCnvDigi(fDispRec(recIdx).dat(.ridx, 0), .dpt, fLink.ch(chx_num)), dpt2) = True Then
                                                                 accDat = accDat + fDispRec(recIdx).dat(.ridx, 0)
                                                                 accCnt = accCnt + 1
                                                             End If
@@ -831,19 +831,19 @@ Partial Public Class FormRecord
                                             Select Case k
                                                 Case 0  '最大
                                                     If maxCnt = 1 Then
-                                                        tim = ChDatCnvDigi(maxDat, .dpt, fLink.ch(0))
+                                                        tim = ChDatCnvDigi(maxDat, .dpt, fLink.ch(chx_num))
                                                     Else
                                                         tim = ""
                                                     End If
                                                 Case 1  '平均
                                                     If accCnt <> 0 Then
-                                                        tim = ChDatCnvDigi(CShort(accDat / accCnt), .dpt, fLink.ch(0))
+                                                        tim = ChDatCnvDigi(CShort(accDat / accCnt), .dpt, fLink.ch(chx_num))
                                                     Else
                                                         tim = ""
                                                     End If
                                                 Case 2
                                                     If curCnt = 1 Then
-                                                        tim = ChDatCnvDigi(curDat, .dpt, fLink.ch(0))
+                                                        tim = ChDatCnvDigi(curDat, .dpt, fLink.ch(chx_num))
                                                     Else
                                                         tim = ""
                                                     End If
@@ -880,7 +880,7 @@ Partial Public Class FormRecord
                                                                     maxCnt = 1
                                                                 End If
                                                             Case 1  '平均
-                                                                If Double.TryParse(ChDatCnvDigi(fDispRec(recIdx).dat(.ridx, 0), .dpt, fLink.ch(0)), dpt2) = True Then
+                                                                If Double.TryParse(ChDatCnvDigi(fDispRec(recIdx).dat(.ridx, 0), .dpt, fLink.ch(chx_num)), dpt2) = True Then
                                                                     accDat = accDat + fDispRec(recIdx).dat(.ridx, 0)
                                                                     accCnt = accCnt + 1
                                                                 End If
@@ -906,19 +906,19 @@ Partial Public Class FormRecord
                                             Select Case k
                                                 Case 0  '最大
                                                     If maxCnt = 1 Then
-                                                        tim = ChDatCnvDigi(maxDat, .dpt, fLink.ch(0))
+                                                        tim = ChDatCnvDigi(maxDat, .dpt, fLink.ch(chx_num))
                                                     Else
                                                         tim = ""
                                                     End If
                                                 Case 1  '平均
                                                     If accCnt <> 0 Then
-                                                        tim = ChDatCnvDigi(CShort(accDat / accCnt), .dpt, fLink.ch(0))
+                                                        tim = ChDatCnvDigi(CShort(accDat / accCnt), .dpt, fLink.ch(chx_num))
                                                     Else
                                                         tim = ""
                                                     End If
                                                 Case 2
                                                     If curCnt = 1 Then
-                                                        tim = ChDatCnvDigi(curDat, .dpt, fLink.ch(0))
+                                                        tim = ChDatCnvDigi(curDat, .dpt, fLink.ch(chx_num))
                                                     Else
                                                         tim = ""
                                                     End If
@@ -959,7 +959,7 @@ Partial Public Class FormRecord
                                                 End If
                                                 With fLink.ch(chx_num)
                                                     If minCnt = 1 Then
-                                                        tim = ChDatCnvDigi(minDat, .dpt, fLink.ch(0))
+                                                        tim = ChDatCnvDigi(minDat, .dpt, fLink.ch(chx_num))
                                                     Else
                                                         tim = ""
                                                     End If
@@ -987,7 +987,7 @@ Partial Public Class FormRecord
                                                     End If
                                                     With fLink.ch(chx_num)
                                                         If minCnt = 1 Then
-                                                            tim = ChDatCnvDigi(minDat, .dpt, fLink.ch(0))
+                                                            tim = ChDatCnvDigi(minDat, .dpt, fLink.ch(chx_num))
                                                         Else
                                                             tim = ""
                                                         End If

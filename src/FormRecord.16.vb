@@ -16,8 +16,9 @@ Partial Public Class FormRecord
         acols = 0
         For j As Integer = 0 To 11
             If fLink.rectyp = 2 Then
-                ' For record type 2, slots at or beyond GrpCnt are treated as empty.
-                If j > GrpCnt - 1 Then
+                ' Record type 2 has one group (GrpCnt); a group beyond it takes channel 1, as in
+                ' CalcMaxMinAve.
+                If CurGrp > GrpCnt - 1 Then
                     nchno = 0
                 Else
                     nchno = fSubTrd.grp.chno(j) - 1

@@ -616,7 +616,8 @@ Partial Public Class FormRecord
 
                 rec = New DataGridViewRow
                 rec.CreateCells(DgvInst)
-                rec.Height = 16
+                ' 20, not 16: under Mono a cell shows no text unless its whole line fits.
+                rec.Height = 20
                 rec.Height = AutoScaleCalHeight(rec.Height, staticASFactor)
                 .Rows.Add(rec)
                 .Rows(i).Visible = False

@@ -57,7 +57,7 @@ Partial Public Class FormRecord
                             .Cells(1).Value = evtno
                             .Cells(2).Value = CInt(fEvtRec(e).almlv)
                             .Cells(3).Value = sts
-                            .Height = 16
+                            .Height = 20    ' a whole text line must fit (Mono)
                         End With
                         .DgvAlm.Rows.Add(dgvrowAlm)
                         dgvrowAlm.Dispose()
@@ -70,7 +70,7 @@ Partial Public Class FormRecord
                             .Cells(0).Value = dt
                             .Cells(1).Value = EvtTable(evtyp)
                             .Cells(2).Value = msg
-                            .Height = 16
+                            .Height = 20    ' a whole text line must fit (Mono)
                         End With
                         .DgvEvt.Rows.Add(dgvrowEvt)
                         dgvrowEvt.Dispose()
@@ -118,7 +118,7 @@ Partial Public Class FormRecord
                         ' row, so the row carries the position of its record in fDispRec.
                         fEvtRec(e).ridx = i
                         .Cells(3).Value = i
-                        .Height = 16
+                        .Height = 20
                     End With
                     .DgvAll.Rows.Add(dgvrowAll)
                     dgvrowAll.Dispose()
@@ -179,7 +179,7 @@ Partial Public Class FormRecord
                             Next
                             dgvrowCmt.Cells(3).Value = i
                         End With
-                        dgvrowCmt.Height = 16
+                        dgvrowCmt.Height = 20
                         dgvrowCmt.Height = AutoScaleCalHeight(dgvrowCmt.Height, staticASFactor)
                         .DgvCmt.Rows.Add(dgvrowCmt)
                         dgvrowCmt.Dispose()
@@ -229,7 +229,7 @@ Partial Public Class FormRecord
                         End If
                     End With
 
-                    rw.Height = 16
+                    rw.Height = 20
                     rw.Height = AutoScaleCalHeight(rw.Height, staticASFactor)
 
                     DgvSing.Rows.Add(rw)
@@ -264,7 +264,7 @@ Partial Public Class FormRecord
                         End If
                     End With
 
-                    rw.Height = 16
+                    rw.Height = 20
                     rw.Height = AutoScaleCalHeight(rw.Height, staticASFactor)
 
                     DgvSing.Rows.Add(rw)

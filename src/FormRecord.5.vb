@@ -292,12 +292,12 @@ Partial Public Class FormRecord
                                 End If
                             End If
                         Next
-                        MMAmaxv(i) = ChDatCnvDigi(max, fLink.ch(ch).dpt, fLink.ch(0))
+                        MMAmaxv(i) = ChDatCnvDigi(max, fLink.ch(ch).dpt, fLink.ch(ch))
                         MMAmaxd(i) = DateFmtConv(maxt, DateFmt, 0)
                         ' DoEvents lets pending window messages run between the long scans.
                         Application.DoEvents()
                     End If
-                    If MMAchkDisp(0) = 1 Then                       '最小
+                    If MMAchkDisp(1) = 1 Then                       '最小
                         Dim min As Short = Short.MaxValue
                         Dim mint As New Date
                         For k As Integer = 0 To fDispRec.Length - 1
@@ -318,11 +318,11 @@ Partial Public Class FormRecord
                                 End Select
                             End If
                         Next
-                        MMAminv(i) = ChDatCnvDigi(min, fLink.ch(ch).dpt, fLink.ch(0))
+                        MMAminv(i) = ChDatCnvDigi(min, fLink.ch(ch).dpt, fLink.ch(ch))
                         MMAmind(i) = DateFmtConv(mint, DateFmt, 0)
                         Application.DoEvents()
                     End If
-                    If MMAchkDisp(0) = 1 Then                       '平均
+                    If MMAchkDisp(2) = 1 Then                       '平均
                         Dim cnt As Integer = 0
                         ' The sum is kept in Long so that many Short readings cannot overflow it.
                         Dim ave As Long = 0
@@ -331,8 +331,8 @@ Partial Public Class FormRecord
                                 With fLink.ch(ch)
                                     Select Case fLink.ch(ch).typ
                                         Case 1
-                                            Dim tmp1 As String = ChDatCnvDigi(fDispRec(k).dat(.ridx, 0), .dpt, fLink.ch(0))
-                                            Dim tmp2 As String = ChDatCnvDigi(fDispRec(k).dat(.ridx, 1), .dpt, fLink.ch(0))
+                                            Dim tmp1 As String = ChDatCnvDigi(fDispRec(k).dat(.ridx, 0), .dpt, fLink.ch(ch))
+                                            Dim tmp2 As String = ChDatCnvDigi(fDispRec(k).dat(.ridx, 1), .dpt, fLink.ch(ch))
                                             Dim ret As Double
                                             ' Readings whose converted text is not numeric are
                                             ' left out of the average. Both values must parse.
@@ -344,7 +344,7 @@ Partial Public Class FormRecord
                                                 cnt += 1
                                             End If
                                         Case Else
-                                            Dim tmp1 As String = ChDatCnvDigi(fDispRec(k).dat(.ridx, 0), .dpt, fLink.ch(0))
+                                            Dim tmp1 As String = ChDatCnvDigi(fDispRec(k).dat(.ridx, 0), .dpt, fLink.ch(ch))
                                             Dim ret As Double
                                             If Double.TryParse(tmp1, ret) Then
                                                 ave += fDispRec(k).dat(.ridx, 0)
@@ -357,7 +357,7 @@ Partial Public Class FormRecord
                         If cnt <> 0 Then
                             ' CShort rounds half to even: a sum of 250 over 4 readings gives 62.5,
                             ' stored as 62. With no readings in the span the text is empty.
-                            MMAavev(i) = ChDatCnvDigi(CShort(ave / cnt), fLink.ch(ch).dpt, fLink.ch(0))
+                            MMAavev(i) = ChDatCnvDigi(CShort(ave / cnt), fLink.ch(ch).dpt, fLink.ch(ch))
                         Else
                             MMAavev(i) = ""
                         End If

@@ -130,7 +130,7 @@ Partial Public Class FormRecord
     End Sub
 
     '右クリックで選択
-    Private Sub DgvCmt_CellMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub DgvCmt_CellMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DgvCmt.CellMouseDown
         If e.Button = MouseButtons.Right AndAlso e.RowIndex >= 0 Then
             DgvCmt.ClearSelection()
             DgvCmt.Rows(e.RowIndex).Selected = True
@@ -138,7 +138,7 @@ Partial Public Class FormRecord
     End Sub
 
     '文字数制限(52バイト)
-    Private Sub DgvCmt_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs)
+    Private Sub DgvCmt_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles DgvCmt.EditingControlShowing
         If TypeOf e.Control Is DataGridViewTextBoxEditingControl Then
             Dim dgv As DataGridView = CType(sender, DataGridView)
             Dim tb As DataGridViewTextBoxEditingControl = CType(e.Control, DataGridViewTextBoxEditingControl)

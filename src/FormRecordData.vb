@@ -259,6 +259,8 @@ Partial Public Class FormRecord
         ' CmnAlm = 1 gets a 2 px mark at the top of the graph.
         If fLink.rectyp <> 2 Then
             Try
+                ' One record wide, at least 1 px (as the bars of DrawGraphMaxMin).
+                DsY = Math.Max(1, K2)
                 For idx = st To ed - 1
                     If fDispRec(idx).CmnAlm = 1 Then
                         DsX = K2 * (idx - st)

@@ -16,9 +16,14 @@ Public Class ModalHelper
     Public ReadOnly Messages As New List(Of String)
 
     Private Sub New(ByVal answer As Func(Of Form, Boolean))
+        ' The answer runs after the tick returns, so a dialog it opens is answered by a later tick.
         AddHandler tmr.Tick, Sub()
                                  For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                     If Not seen.Contains(f) AndAlso f.Visible AndAlso answer(f) Then seen.Add(f)
+                                     If Not seen.Contains(f) AndAlso f.Visible Then
+                                         seen.Add(f)
+                                         Dim frm As Form = f
+                                         f.BeginInvoke(New MethodInvoker(Sub() If Not answer(frm) Then seen.Remove(frm)))
+                                     End If
                                  Next
                              End Sub
         tmr.Start()
