@@ -292,7 +292,7 @@ Public Class FormRTtrend
                     End If
                     i += 1
                 Next
-                rdat.Height = 19
+                rdat.Height = 20
                 DgvCur.Rows.Add(rdat)
                 rdat.Dispose()
             Next
@@ -438,7 +438,7 @@ Public Class FormRTtrend
             For i = 0 To INST_MAX - 1
                 rdat = New DataGridViewRow()
                 rdat.CreateCells(DgvInst)
-                rdat.Height = 16
+                rdat.Height = 20
                 .Rows.Add(rdat)
                 .Rows(i).Visible = False
                 rdat.Dispose()
@@ -483,9 +483,9 @@ Public Class FormRTtrend
             ' GrpCur height must be set first, because the scale panel height, and from it the
             ' graph height, are derived from it.
             If DgvCur.Width < 883 Then
-                GrpCur.Height = 95
+                GrpCur.Height = 98
             Else
-                GrpCur.Height = 78
+                GrpCur.Height = 81
             End If
 
             PnlScale.Height = PnlGraph.Height - PnlScale.Top - GrpCur.Height - GRH_MRG
@@ -932,6 +932,52 @@ Public Class FormRTtrend
             Loop
             g.DrawLine(pn, 0, GRH_MRG, .Width, GRH_MRG)
             g.DrawLine(pn, 0, hltmp, .Width, hltmp)
+        End With
+        pn.Dispose()
+    End Sub
+    '-------------------------------------------------------------------------------
+    '　トレンド(平均・瞬時)の描画処理
+    '-------------------------------------------------------------------------------
+    Private Sub DrawGraphAvgInst(ByVal g As Graphics, ByVal cno As Integer, ByVal dcnt As Integer, ByVal st As Long)
+        ' st is the newest slot in the window, drawn at the right edge; each older record lies
+        ' K2 px further left, as in DrawGraphTime. When several records share a pixel column, the
+        ' column gets one stroke from their lowest to their highest value.
+        If cno < 0 OrElse dcnt < 2 OrElse gTrendDat(VmNo).pos = 0 Then Exit Sub
+        Dim lo As Integer = GetRangeLo(cno)
+        Dim hi As Integer = GetRangeHi(cno, lo)
+        If lo >= hi Then Exit Sub
+
+        If st < 0 Then st += RT_MAX
+        Dim cnt As Long = Min(dcnt, If(gTrendDat(VmNo).pos > RT_MAX, RT_MAX, st + 1))
+        Dim gw As Integer = PicGraph.Width - 1
+        Dim K2 As Single = CSng(gw / (dcnt - 1))
+        Dim Wk As Single = CSng((PicGraph.Height - 20) / (hi - lo))
+        Dim ydiv As Single = PicGraph.Height - GRH_MRG
+        Dim dots As Integer = Max(1, CInt(Fix((dcnt - 1) / Max(gw, 1))))
+        Dim PbX, PpY As Single
+        Dim k As Long = 0
+        Dim pn As New Pen(gTrendSet(VmNo).Ch(cno).cl)
+
+        With gTrendDat(VmNo).rt
+            Do While k < cnt
+                Dim m1 As Short = .rcd((st - k + RT_MAX) Mod RT_MAX).dat(cno)
+                Dim m2 As Short = m1
+                Dim n As Integer = 1
+                Do While n < dots AndAlso k + n < cnt
+                    Dim v As Short = .rcd((st - k - n + RT_MAX) Mod RT_MAX).dat(cno)
+                    m1 = Min(m1, v)
+                    m2 = Max(m2, v)
+                    n += 1
+                Loop
+                Dim x As Single = gw - k * K2
+                Dim y1 As Single = ydiv - (m1 - lo) * Wk
+                Dim y2 As Single = ydiv - (m2 - lo) * Wk
+                If k > 0 Then g.DrawLine(pn, PbX, PpY, x, y2)
+                If m1 <> m2 Then g.DrawLine(pn, x, y2, x, y1)
+                PbX = x
+                PpY = y1
+                k += n
+            Loop
         End With
         pn.Dispose()
     End Sub
@@ -1410,9 +1456,9 @@ Public Class FormRTtrend
         Dim pCnt As Integer
         Dim i As Integer
 
-        ' Pages hold INST_MAX records, rounded up, over at most 86400 records; e.g. pos 2501 gives
-        ' 2500 records and 3 pages.
-        sCnt = Min(gTrendDat(VmNo).pos - 1, 86400)
+        ' Pages hold INST_MAX records, rounded up, over at most 86400 records; e.g. pos 2500 gives
+        ' 3 pages.
+        sCnt = Min(gTrendDat(VmNo).pos, 86400)
         pCnt = sCnt \ INST_MAX
         If (sCnt Mod INST_MAX) <> 0 Then
             pCnt = pCnt + 1
@@ -1779,8 +1825,8 @@ Public Class FormRTtrend
                             ' Bits 0 to 3 of the channel status drive the tile's status marks.
                             UcDigi(idx).setStatus(i, IntBitChk(.sts(ch), i))
                         Next
+                        idx += 1
                     End If
-                    idx += 1
                 Next
             End With
         Catch ex As Exception
@@ -2290,7 +2336,7 @@ EndFunc:
 
             With req.dat
                 .stno = CByte(stno)
-                .fcode = &H6
+                .fcode = MODBUS_FCODE_RW_WM
                 .adrs = adrs
                 .wcnt = 1
                 .bcnt = CByte(.wcnt * 2)

@@ -252,10 +252,11 @@ Partial Public Class FormRecord
 
 				wDate = fDispRec(i).rectime
 
-				' Both ends of the range are inclusive. The trend export filters by time whatever
-				' rng holds.
-				If (DateDiff(DateInterval.Second, sttim, wDate) >= 0 And _
-				   DateDiff(DateInterval.Second, wDate, edtim) >= 0) Then
+				' rng 0 writes every record (as the event and comment exports do); otherwise both
+				' ends of the range are inclusive.
+				If (rng = 0 Or ( _
+				   DateDiff(DateInterval.Second, sttim, wDate) >= 0 And _
+				   DateDiff(DateInterval.Second, wDate, edtim) >= 0)) Then
 
 					'データ
 					CSVdata.Length = 0

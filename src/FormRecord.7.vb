@@ -132,6 +132,8 @@ Partial Public Class FormRecord
     '右クリックで選択
     Private Sub DgvCmt_CellMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DgvCmt.CellMouseDown
         If e.Button = MouseButtons.Right AndAlso e.RowIndex >= 0 Then
+            ' TsmCmtDel deletes the current row's comment: make the right-clicked row current
+            DgvCmt.CurrentCell = DgvCmt.Item(0, e.RowIndex)
             DgvCmt.ClearSelection()
             DgvCmt.Rows(e.RowIndex).Selected = True
         End If

@@ -75,7 +75,7 @@ Module ModbusTcp
     ''' Fifteen bytes including the header: address, word count, byte count and one register value.
     ''' </summary>
     <StructLayout(LayoutKind.Sequential, pack:=1)> _
-    Public Structure stModbusReqSingle                           'send Data Format(FC6)
+    Public Structure stModbusReqSingle                           'send Data Format(FC16, 1 register)
         Dim hed As stModbusHead
         Dim dat As stModbusDataReqSingle
     End Structure
@@ -309,7 +309,7 @@ Module ModbusTcp
 
         Try
             Do
-                sl = ns.Read(buf, 0, buf.Length)        '受信データを読込む
+                sl = ns.Read(buf, tl, buf.Length - tl)  '受信データを読込む
                 If (sl = 0) Then                        '切断（サーバ切断）された場合
                     Dim msg As String = XmlModule.GetXmlMsg(PublicDefine.gCulture, "msg", &HB)
                     MsgBoxEx(frm, msg, MsgBoxStyle.Exclamation, "")
@@ -318,7 +318,7 @@ Module ModbusTcp
                 ms.Write(buf, tl, sl)                   '受信データを追加
                 tl = tl + sl
                 System.Threading.Thread.Sleep(COMM_WAIT_TIME)
-            Loop While (ns.DataAvailable)
+            Loop While ns.DataAvailable AndAlso tl < buf.Length
 
         Catch ex As Exception
 

@@ -10,7 +10,10 @@ Module PublicModule
     ''' <summary>
     ''' Returns the user's locale id, which the file readers turn into a CultureInfo.
     ''' </summary>
-    Public Declare Auto Function GetUserLCID Lib "kernel32.dll" Alias "GetUserDefaultLCID" () As Int32
+    Public Function GetUserLCID() As Int32
+        ' kernel32 GetUserDefaultLCID is Windows-only (it throws under Mono); the user's locale is CurrentCulture.
+        Return Globalization.CultureInfo.CurrentCulture.LCID
+    End Function
 
     ''' <summary>
     ''' Kind is Utc, so FromUnixTime results are UTC.

@@ -120,9 +120,10 @@ Partial Public Class FormRecord
                     End With
                 Next
 
-                .prevfname = LineInput(fn)
-                .nextfname = LineInput(fn)
-                .mngfname = LineInput(fn)
+                ' WriteLine wrote these quoted; LineInput keeps the quotes
+                .prevfname = LineInput(fn).Replace("""", "")
+                .nextfname = LineInput(fn).Replace("""", "")
+                .mngfname = LineInput(fn).Replace("""", "")
                 .fcnt = LineInput(fn)
                 ReDim fLink.fname(.fcnt - 1)
                 For ii = 0 To .fcnt - 1

@@ -9,6 +9,7 @@ if ! lpstat -d 2>/dev/null | grep -q PDF; then
   lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd
   lpadmin -d PDF
 fi
+dotnet build stubs/ModbusRecorder/ModbusRecorder.vbproj -nologo -v q
 dotnet build tests/ExSecViewer.Tests.vbproj -nologo -v q
 runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 cd tests/bin/Debug/net48
