@@ -41,7 +41,7 @@ Public Class RecordViewTests
     End Function
 
     Private Shared Function Cells(ByVal g As DataGridView, ByVal col As Integer) As String()
-        Return g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(col).FormattedValue).Trim()).ToArray()
+        Return g.Rows.Cast(Of DataGridViewRow).Select(Function(r) Trim(CStr(r.Cells(col).FormattedValue))).ToArray()
     End Function
 
     <Fact>
@@ -240,10 +240,11 @@ Public Class RecordViewTests
         Dim before As Integer = TraceY(frm, 100, PublicDefine.ColorTbl(0).bgcl)
         ' ch1 (0..1000) gets its own range 0..200: record 100 moves from near the bottom to mid height.
         Using ModalHelper.Handle(Of DlgScale)(Sub(d)
-                                                 With PublicDefine.wkLink.grp(d.gidx).ch(0)
-                                                     .man = 1 : .mLo = 0 : .mHi = 200
-                                                 End With
-                                                 d.DialogResult = DialogResult.OK
+                                                 Dim row = d.DgvScl.Rows(0)
+                                                 row.Cells(d.ColMan.Index).Value = True
+                                                 row.Cells(d.ColLo.Index).Value = "0"
+                                                 row.Cells(d.ColHi.Index).Value = "200"
+                                                 d.OK_Button.PerformClick()
                                              End Sub)
             frm.SetRecordScale()
         End Using
