@@ -27,7 +27,10 @@ Public Class DlgReportPrint
     End Sub
 
     Private Sub DlgReportPrint_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        Dim rec As FormRecord = CType(Me.Owner, FormRecord)
+        ' Shown from a record window inside FormMain, the owner is FormMain (the top-level form):
+        ' the record is then its active child.
+        Dim rec As FormRecord = TryCast(Me.Owner, FormRecord)
+        If rec Is Nothing Then rec = CType(Me.Owner.ActiveMdiChild, FormRecord)
         recStTim = rec.GetStEdTime(0)
         recEdTim = rec.GetStEdTime(1)
         Dim fmt As Integer = CInt(Val(GetXmlSetting("/data/fmt")))

@@ -529,7 +529,10 @@ Public Class DlgSecurityList
         End Select
 
         If cellColor = Color.White Then     'CRCチェックからの条件判別がor付近された場合
-            If sl.orgend = "0:00:00" Then                           'データがエラーであれば
+            ' orgend is the stop time as ConvToDate's Date turned to text; no stop time is Date(0),
+            ' which prints as its time only ("0:00:00" in ja-JP, "12:00:00 AM" in en-US).
+            Dim oe As Date
+            If Date.TryParse(sl.orgend, Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.NoCurrentDateDefault, oe) AndAlso oe = New Date(0) Then 'データがエラーであれば
                 Dim cnt As Integer = 0
                 For i As Integer = 0 To sl.siginf.Length - 1            '署名作業が行われているか確認
                     If sl.siginf(i).sts <> 0 Then
@@ -731,6 +734,8 @@ Public Class DlgSecurityList
                 ' The delete option applies to this run only and is cleared afterwards.
                 ExSecRenewal(fdlg.SelectedPath, CheckDmtDelete.Checked)
                 CheckDmtDelete.Checked = False
+                ' The merged SecList.mng of the selected recorder is read again into SecList and the grid.
+                ComboRecoder_SelectedIndexChanged(ComboRecoder, EventArgs.Empty)
 
             End If
         End If
@@ -822,6 +827,8 @@ Public Class DlgSecurityList
                 ' delete option is never used for an import.
                 ExSecRenewal(fdlg.SelectedPath, False)      '外部リストをSecリストに反映
                 ExSecImport(fdlg.SelectedPath)      '外部リストをSecリストにコピー
+                ' The merged SecList.mng of the selected recorder is read again into SecList and the grid.
+                ComboRecoder_SelectedIndexChanged(ComboRecoder, EventArgs.Empty)
             End If
         End If
         fdlg.Dispose()
@@ -1242,6 +1249,7 @@ Public Class DlgSecurityList
                         ' fdaDirectory. Directories of records that are only updated are not
                         ' added.
                         Dim fSubSeclist As New List(Of String)                  'DST/DMTが変化するフォルダ
+                        Dim badUserDirs As New List(Of String)                  'user.datのCRCが異常なフォルダ(集約先)
                         'フォルダ内のファイルを検出
                         Dim folderFiles() As String = Directory.GetFiles(Folders, "*", SearchOption.AllDirectories)
                         Dim foldercur As String = ""
@@ -1689,19 +1697,9 @@ Public Class DlgSecurityList
                                     'IIfによる精査に変更(2016/12/13)
                                     Dim icrc As Integer = IIf(crc = crcUser, 0, -1)
                                     If icrc = -1 Then
-                                        '比較元リストから比較先リストのフォルダパスと異なるフォルダパスのファイルを検索（見つけたCRCステータスが0になっていれば）
-                                        Dim folder1 As String = System.IO.Path.Combine(fdaDirectory, convertAbsolutePathToRelativePath(folder, Folders))
-                                        ' On a mismatch, every listed record whose secnam does not
-                                        ' start with this recorder's path under fdaDirectory, and
-                                        ' whose crcsts is still 0, is set to 2. ammSecList must
-                                        ' not be Nothing here, or the exception path below runs.
-                                        For i As Integer = 0 To ammSecList.Length - 1
-                                            If ammSecList(i).secnam.IndexOf(folder1) <> 0 Then        'フォルダパスが異なっていアイテムであり
-                                                If ammSecList(i).crcsts = 0 Then    ' statusがデフォルトであれば
-                                                    ammSecList(i).crcsts = 2        'statusを２(user info erro)に
-                                                End If
-                                            End If
-                                        Next
+                                        ' The records of this folder (under fdaDirectory) are marked
+                                        ' after the file loop, as their .secm/.secs may come later.
+                                        badUserDirs.Add(System.IO.Path.Combine(fdaDirectory, convertAbsolutePathToRelativePath(folder, Path.GetDirectoryName(Files))))
                                     End If
 
                                 Catch ex As Exception
@@ -1733,6 +1731,16 @@ Public Class DlgSecurityList
                         ' copied or overwritten above stay.
                         If dlgRead.CancelExe Then   '処理中に中止押されていれば親ループも中止
                             Exit For
+                        End If
+                        ' user.datのCRC異常: そのフォルダの記録でstatusがデフォルトのものを２(user info error)に
+                        If ammSecList IsNot Nothing Then
+                            For Each bad As String In badUserDirs
+                                For i As Integer = 0 To ammSecList.Length - 1
+                                    If ammSecList(i).secnam.IndexOf(bad) = 0 AndAlso ammSecList(i).crcsts = 0 Then
+                                        ammSecList(i).crcsts = 2
+                                    End If
+                                Next
+                            Next
                         End If
                         '以降ループ内　同系統フォルダで処理完結するファイル（現在のフォルダ以降をコピー、当フォルダ内のStsファイルを書き換え）
                         '親フォルダパスがSubSequencialリストにあれば処理を行う

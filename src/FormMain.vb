@@ -110,7 +110,8 @@ Public Class FormMain
 
     Private Sub MenuFileSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuFileSave.Click
         If ActiveRecord() Is Nothing Then Return
-        Using dlg As New SaveFileDialog With {.Filter = "Link files (*.dlk)|*.dlk"}
+        'リンクファイルはデータと同じフォルダに置く
+        Using dlg As New SaveFileDialog With {.Filter = "Link files (*.dlk)|*.dlk", .InitialDirectory = IO.Path.GetDirectoryName(ActiveRecord.FilePath)}
             If dlg.ShowDialog(Me) = DialogResult.OK Then
                 ActiveRecord.SaveLinkFile(dlg.FileName)
             End If

@@ -28,12 +28,13 @@ Partial Public Class FormRecord
         If fLink.prt.typ = 1 Then
             PrintPageMax = 1
         Else
-            ' Each page covers the record span shown on screen (EdIdx - StIdx). Example: 1000
-            ' records with a 100-record view give 1000 \ 100 = 10 pages, plus one more when the
-            ' remainder test below is non-zero.
-            PrintPageMax = RecCnt \ (EdIdx - StIdx)
+            ' Each page covers the record span shown on screen (EdIdx - StIdx), and neighbouring
+            ' pages share their boundary record, so n pages reach record n * span. Example: 200
+            ' records (0 to 199) with a 100-record view give 199 \ 100 = 1 page, plus one more for
+            ' the remainder.
+            PrintPageMax = (RecCnt - 1) \ (EdIdx - StIdx)
             'ﾚｺｰﾄﾞを１ページに印字できないとき
-            If (RecCnt Mod (EdIdx - StIdx + 1)) > 0 Then PrintPageMax += 1
+            If ((RecCnt - 1) Mod (EdIdx - StIdx)) > 0 Then PrintPageMax += 1
             ' Multi-page prints take the printer's own default page settings. Only the margins
             ' from PageSet carry over, so the Landscape setting above is replaced with the rest.
             With PrintDoc
@@ -255,6 +256,7 @@ Partial Public Class FormRecord
             End If
         End If
 
+        If Not DirectCast(ParentForm, FormMain).previewMode Then SetPrintPageUnit(e.Graphics)
         ' イメージの設定
         imgPrint = New Bitmap(e.MarginBounds.Width, e.MarginBounds.Height)
         e.Graphics.DrawImage(imgPrint, e.MarginBounds.Left, e.MarginBounds.Top)  'ビットマップの大きさで出力する
@@ -272,7 +274,7 @@ Partial Public Class FormRecord
 
             g.TranslateTransform(e.MarginBounds.Left, e.MarginBounds.Top)
             PrintImageDraw(g, e.MarginBounds.Left, e.MarginBounds.Top)
-            g.ResetTransform()
+            ResetPrintTransform(g)
 
             ' イメージの外側を白く塗る
             Dim pageArea As Rectangle = e.PageBounds
@@ -285,7 +287,7 @@ Partial Public Class FormRecord
         Catch ex As Exception
             MsgBoxEx(Me, ex.Message, MsgBoxStyle.Critical, "")
         End Try
-        g.Dispose()
+        ' e.Graphics belongs to the print controller, which ends the page with it: not disposed here
 
         ' 印刷するページ数
         If fLink.prt.typ = 0 Then
@@ -348,7 +350,7 @@ Partial Public Class FormRecord
         g.TranslateTransform(0, hp + i / 2 + g.MeasureString(fLink.prt.y, fnt).Width / 2)
         g.RotateTransform(-90)
         g.DrawString(fLink.prt.y, fnt, Brushes.Black, 0, 0)
-        g.ResetTransform()
+        ResetPrintTransform(g)
 
         ' Re-applies the margin offset lost by the ResetTransform above.
         g.TranslateTransform(dx, dy)

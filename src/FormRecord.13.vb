@@ -225,6 +225,7 @@ Partial Public Class FormRecord
         Dim y As Integer = e.MarginBounds.Top
         Dim w As Integer = e.MarginBounds.Width
         Dim h As Integer = e.MarginBounds.Height
+        If Not CType(Me.ParentForm, FormMain).previewMode Then SetPrintPageUnit(e.Graphics)
         ' The bitmap is sized to the margin bounds. PrintInstImageDraw takes its footer line and
         ' right edge from its height and width.
         imgPrint = New System.Drawing.Bitmap(w, h)
@@ -242,7 +243,7 @@ Partial Public Class FormRecord
             Call PrintInstImageDraw(gr, e)
 
             ' 用紙余白外印刷領域のクリア
-            gr.ResetTransform()
+            ResetPrintTransform(gr)
             ' Paints everything outside the margin rectangle white so that drawing which ran past
             ' the margins does not print. XOR with a rectangle inside the page leaves only the
             ' border strip.
@@ -256,7 +257,7 @@ Partial Public Class FormRecord
             Call MsgBoxEx(Me, ex.Message, MsgBoxStyle.Critical, "")
         End Try
 
-        gr.Dispose()
+        ' e.Graphics belongs to the print controller, which ends the page with it: not disposed here
 
         '印刷終了するか判断する
         If (CType(Me.ParentForm, FormMain).previewMode) OrElse (CurrentPage >= PrintPageMax) OrElse _
@@ -301,7 +302,7 @@ Partial Public Class FormRecord
 
         g.TranslateTransform(0, SectionLine + LP_Height / 2 + g.MeasureString(fLink.prt.y, smallfont).Width / 2)
         g.RotateTransform(-90)
-        g.ResetTransform()
+        ResetPrintTransform(g)
 
         g.TranslateTransform(ori_x, ori_y)
 

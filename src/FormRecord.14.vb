@@ -291,6 +291,7 @@ Partial Public Class FormRecord
             If CurrentPage = 1 Then CurrentPage = e.PageSettings.PrinterSettings.FromPage
         End If
 
+        If Not CType(Me.ParentForm, FormMain).previewMode Then SetPrintPageUnit(e.Graphics)
         rct = e.MarginBounds
         imgPrint = New Bitmap(rct.Width, rct.Height)
         e.Graphics.DrawImage(imgPrint, 0, 0)
@@ -305,7 +306,7 @@ Partial Public Class FormRecord
             PrintReportImageDraw(g, e)
 
             'グラフィック オブジェクトの座標変換をリセットします 
-            g.ResetTransform()
+            ResetPrintTransform(g)
 
             '印刷範囲の外の色を塗りつぶします
             Dim rg As Region = New Region(e.PageBounds)
@@ -318,7 +319,7 @@ Partial Public Class FormRecord
         Catch oExcept As Exception
             MsgBoxEx(Me, oExcept.Message, MsgBoxStyle.Critical, "")
         End Try
-        g.Dispose()
+        ' e.Graphics belongs to the print controller, which ends the page with it: not disposed here
 
         ''次のページ、印刷が終了するかどうか決定する
         If CType(ParentForm, FormMain).previewMode = True OrElse _

@@ -83,7 +83,7 @@ Partial Public Class FormRecord
         sgImgBottom = imgPrint.Height - sgImgHeight
         g.TranslateTransform(0, sgImgHeight + sgImgBottom / 2 + g.MeasureString(fLink.prt.y, objFont).Width / 2)
         g.RotateTransform(-90)
-        g.ResetTransform()
+        ResetPrintTransform(g)
         ' After the reset, only this translation applies. All later coordinates are relative to
         ' the top-left corner of the margin bounds.
         g.TranslateTransform(Left, Top)
@@ -281,7 +281,7 @@ Partial Public Class FormRecord
                             chx_num = fMainTrd.grp(CurGrp).chno(i) - 1
                         End If
                         If (chx_num <> -1) Then
-                            If fLink.ch(chx_num).typ <> 1 Then
+                            If fLink.ch(chx_num).typ <> 0 And fLink.ch(chx_num).typ <> 1 Then
                                 ' Column count per channel: the maximum item takes two columns
                                 ' (maximum and minimum), and average and instant take one each.
                                 ' This count has to match the one in the drawing loops, or strips

@@ -28,7 +28,8 @@ Partial Public Class FormRecord
             End If
 
             If nchno <> -1 Then
-                If fLink.ch(nchno).typ <> 1 Then
+                ' Channels that are not recorded (typ 0) get no report columns, as in the drawing.
+                If fLink.ch(nchno).typ <> 0 And fLink.ch(nchno).typ <> 1 Then
                     'チェックされているアイテムにより項目数をカウント
                     If ReportItem(0) = 1 Then
                         acols = acols + 2

@@ -480,6 +480,7 @@ Partial Public Class FormRecord
             End If
         End If
 
+        If Not CType(Me.ParentForm, FormMain).previewMode Then SetPrintPageUnit(e.Graphics)
         Dim marginBounds As System.Drawing.Rectangle = e.MarginBounds
 
         '印刷範囲のBitmapオブジェクト作成（サイズを指定）
@@ -500,7 +501,7 @@ Partial Public Class FormRecord
             PrintMinMaxAveImageDraw(g, e)
 
             ' The transform is reset so the mask below is built in page coordinates.
-            g.ResetTransform()
+            ResetPrintTransform(g)
 
             Dim smask As System.Drawing.Region
             Dim prnP As System.Drawing.Rectangle
@@ -517,8 +518,7 @@ Partial Public Class FormRecord
         Catch ex As Exception
             MsgBoxEx(Me, ex.Message, MsgBoxStyle.Critical, "")
         End Try
-        'Graphics を解放する
-        g.Dispose()
+        ' e.Graphics belongs to the print controller, which ends the page with it: not disposed here
 
         'PrintDocument.PrintPageイベントの終端
         ' HasMorePages プロパティに True を設定することで

@@ -36,7 +36,7 @@ Partial Public Class FormRecord
         CalY = imgPrint.Height - MaxX
         g.TranslateTransform(0, CSng(MaxX + (CalY / 2) + g.MeasureString(fLink.prt.y, ft).Width / 2))    '文字の中心点へ移動
         g.RotateTransform(-90)                                                                          '90度回転(反時計回り)
-        g.ResetTransform()
+        ResetPrintTransform(g)
 
         '最上部余白分スタートにオフセットする
         g.TranslateTransform(OFF_X, OFF_Y)

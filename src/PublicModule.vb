@@ -10,10 +10,7 @@ Module PublicModule
     ''' <summary>
     ''' Returns the user's locale id, which the file readers turn into a CultureInfo.
     ''' </summary>
-    Public Function GetUserLCID() As Int32
-        ' kernel32 GetUserDefaultLCID is Windows-only (it throws under Mono); the user's locale is CurrentCulture.
-        Return Globalization.CultureInfo.CurrentCulture.LCID
-    End Function
+    Public Declare Auto Function GetUserLCID Lib "kernel32.dll" Alias "GetUserDefaultLCID" () As Int32
 
     ''' <summary>
     ''' Kind is Utc, so FromUnixTime results are UTC.
@@ -257,7 +254,8 @@ Module PublicModule
     Function ChDatCnvExt(ByVal dat As UInt16, ByVal dp As Integer, ByVal Lo As Integer, ByVal Hi As Integer) As String
         Dim d As Double = CDbl(Hi)
         Dim d2 As Double = CDbl(Lo)
-        Return ChDatCnv(dat * (d - d2) / 60000.0 - (-30000.0 * Hi - 30000.0 * Lo) / 60000.0, dp)
+        ' Unsigned counts run from 0 at Lo to 60000 at Hi, the inverse of CnvExtToUCnt.
+        Return ChDatCnv(dat * (d - d2) / 60000.0 + d2, dp)
     End Function
 
     ''' <summary>
