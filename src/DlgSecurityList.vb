@@ -1128,6 +1128,7 @@ Public Class DlgSecurityList
         Dim fcou As Integer = 0                '読込んだ個数を記録
 
         Dim secdirs() As String = Directory.GetDirectories(folder)              '全てのフォルダパスを格納
+        Array.Sort(secdirs)         'Windows(NTFS)と同じ名前順(Monoでは順不同)
 
         '読込中進捗バー表示
         dlgRead = New DlgReading()
@@ -1152,7 +1153,7 @@ Public Class DlgSecurityList
                         ' is in a parent segment, so the child C:\EXSEC_old\in\EXSEC_R1 is
                         ' skipped. The second pass uses the same test, so the total fits the
                         ' folders processed.
-                        If Folders.IndexOf("\", Folders.IndexOf("EXSEC_")) = -1 Then        '該当文字列より後方のリストにパスを含まなければ
+                        If Folders.IndexOf(Path.DirectorySeparatorChar, Folders.IndexOf("EXSEC_")) = -1 Then        '該当文字列より後方のリストにパスを含まなければ
                             '抽出したファイルパスに".secm"が含まれていれば、secmファイル発見の信号を出す
                             If (0 <= Files.IndexOf(".secm")) Or (0 <= Files.IndexOf(".secs")) Or (0 <= Files.IndexOf("user.dat")) Then
                                 ' Files match by substring anywhere in the full path, not by
@@ -1187,7 +1188,7 @@ Public Class DlgSecurityList
                 Console.WriteLine(Folders)
                 '抽出したフォルダパスに"EXSEC_"が含まれていれば
                 If (0 <= Folders.IndexOf("EXSEC_")) Then
-                    If Folders.IndexOf("\", Folders.IndexOf("EXSEC_")) = -1 Then        '該当文字列より後方のリストにパスを含まなければ
+                    If Folders.IndexOf(Path.DirectorySeparatorChar, Folders.IndexOf("EXSEC_")) = -1 Then        '該当文字列より後方のリストにパスを含まなければ
                         Dim ridx As Integer = -1
                         ' The recorder name is the text after "EXSEC_", so EXSEC_R1 gives R1. It
                         ' must equal RecList(i).name exactly for the folder to join an existing
@@ -1252,6 +1253,7 @@ Public Class DlgSecurityList
                         Dim badUserDirs As New List(Of String)                  'user.datのCRCが異常なフォルダ(集約先)
                         'フォルダ内のファイルを検出
                         Dim folderFiles() As String = Directory.GetFiles(Folders, "*", SearchOption.AllDirectories)
+                        Array.Sort(folderFiles)     '名前順(記録の並び)
                         Dim foldercur As String = ""
                         Dim folderpre As String = ""
                         For Each Files As String In folderFiles
@@ -1892,7 +1894,7 @@ Public Class DlgSecurityList
         ' and equal paths give an empty string.
         Dim uri1 = New Uri(folder1 + "\")
         Dim uri2 = New Uri(folder2 + "\")
-        Return uri1.MakeRelativeUri(uri2).ToString().Replace("/", "\")
+        Return uri1.MakeRelativeUri(uri2).ToString().Replace("/"c, Path.DirectorySeparatorChar)
     End Function
 
     'ExSecリスト書き込み
