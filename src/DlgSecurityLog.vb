@@ -331,7 +331,13 @@ Public Class DlgSecurityLog
         If DirectCast(dgvLogList.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewDisableButtonCell).Enabled = False Then Exit Sub
 
         Dim parafn As String = SetParameterFile(e.RowIndex)
-        System.Diagnostics.Process.Start(GetParameterFile(fpath, parafn))
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            ' Mono's shell execute does not hand a document to the desktop's opener (it throws
+            ' "Access denied"), so the opener, xdg-open, is started directly.
+            System.Diagnostics.Process.Start(New ProcessStartInfo("xdg-open", """" & GetParameterFile(fpath, parafn) & """") With {.UseShellExecute = False})
+        Else
+            System.Diagnostics.Process.Start(GetParameterFile(fpath, parafn))
+        End If
     End Sub
 
 #End Region
@@ -655,34 +661,22 @@ Public Class DlgSecurityLog
     End Function
 
     Private Function IsParameterFile(ByVal dirPath As String, ByVal fileName As String) As Boolean
-        Dim ch As String = Chr(&H5C)    '"\"
-
-        ' Searches back to the second-last backslash, so the path is cut to the folder above the
-        ' log's folder. Example: "C:\a\log\sec.bin" gives "C:\a", and the file checked is
-        ' "C:\a\prm\002_YYMMDD.dps". A path with fewer than two backslashes throws.
-        Dim idx As Integer = dirPath.LastIndexOf(ch)
-        Dim idx2 As Integer = idx - ch.Length
-        If idx2 < dirPath.Length Then
-            idx = dirPath.LastIndexOf(ch, idx2)
-        End If
+        ' The path is cut to the folder above the log's folder. Example: "C:\a\log\sec.bin" gives
+        ' "C:\a", and the file checked is "C:\a\prm\002_YYMMDD.dps". Path functions, not a search
+        ' for "\", so that "/" paths (Mono) work too.
+        Dim dir As String = IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(dirPath))
         Return IO.File.Exists(IO.Path.ChangeExtension(IO.Path.Combine( _
-                            IO.Path.Combine(dirPath.Substring(0, idx), "prm"), fileName), "dps"))
+                            IO.Path.Combine(dir, "prm"), fileName), "dps"))
 
     End Function
 
     Private Function GetParameterFile(ByVal dirPath As String, ByVal fileName As String) As String
-        Dim ch As String = Chr(&H5C)     '"\"
-
         ' Same folder rule as IsParameterFile. The two must stay in step so that a button enabled
         ' there opens the file built here.
-        Dim idx As Integer = dirPath.LastIndexOf(ch)
-        Dim idx2 As Integer = idx - ch.Length
-        If idx2 < dirPath.Length Then
-            idx = dirPath.LastIndexOf(ch, idx2)
-        End If
+        Dim dir As String = IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(dirPath))
 
         Return IO.Path.ChangeExtension(IO.Path.Combine( _
-                            IO.Path.Combine(dirPath.Substring(0, idx), "prm"), fileName), "dps")
+                            IO.Path.Combine(dir, "prm"), fileName), "dps")
     End Function
 
     Private Sub DlgSecurityLog_SizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.SizeChanged

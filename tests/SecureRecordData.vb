@@ -10,25 +10,39 @@ Imports Ex.SecViewer.FileFmtDef
 ''' time, no signatures, dmtcrc of each trend file), its chain T&lt;seq&gt;_1.dmt → T&lt;seq&gt;_2.dmt
 ''' (stMainTrd headers, no records), user.dat (one user, stUsrFile, XOR 0xFF) and
 ''' security_log.dat (stSecLog, one entry). Integers the readers swap are big-endian; text is ASCII.
+''' With records, the chain is instead RecordData.WriteMain's T0001.dmt → T0002.dmt (with records,
+''' .dme and .dmc), so that a FormRecord can open the record. user.dat also holds Guest (level 1
+''' without the signing permission).
 ''' </summary>
 Public Module SecureRecordData
     Public Const Recorder As String = "R1"
     Public Const SerialNo As String = "SN-SEC-01"
     Public Const User As String = "admin"
     Public Const Pass As String = "pass1"
+    Public Const Guest As String = "guest"
+    Public Const GuestPass As String = "pass2"
     Public ReadOnly RunTime As New Date(2024, 3, 4, 5, 6, 7)
     Public ReadOnly UpdTime As New Date(2024, 3, 4, 6, 0, 0)
 
     ''' <summary>Writes sequence folder seq under root and returns the path of its .secm.</summary>
-    Public Function WriteMedia(ByVal root As String, ByVal seq As String) As String
+    Public Function WriteMedia(ByVal root As String, ByVal seq As String, Optional ByVal records As Boolean = False) As String
         Dim dir As String = Path.Combine(Path.Combine(root, "EXSEC_" & Recorder), seq)
         Directory.CreateDirectory(dir)
         Dim secm As String = "M" & seq
         Dim dmt() As String = {"T" & seq & "_1", "T" & seq & "_2"}
+        If records Then
+            File.Delete(RecordData.WriteMain(dir))
+            dmt = {"T0001", "T0002"}
+        End If
 
         Dim mng As New stMainMngFDA(0)
         mng.hed = NewHead()
         For n As Integer = 0 To dmt.Length - 1
+            If records Then
+                Dim rb() As Byte = File.ReadAllBytes(Path.Combine(dir, dmt(n) & ".dmt"))
+                mng.crc.dmtcrc(n) = CrcModule.CalcCrcValue(rb, 0, rb.Length)
+                Continue For
+            End If
             Dim trd As New stMainTrd(0)
             trd.hed = NewHead()
             Tim(trd.subhed.runtime, RunTime)
@@ -62,7 +76,8 @@ Public Module SecureRecordData
         Return secmPath
     End Function
 
-    ''' <summary>user.dat with User/Pass in slot 0 (level 0); CRC over all but the last four bytes.</summary>
+    ''' <summary>user.dat with User/Pass in slot 0 (level 0) and Guest/GuestPass in slot 1 (level 1,
+    ''' no permissions); CRC over all but the last four bytes.</summary>
     Public Sub WriteUser(ByVal fpath As String)
         Dim usr As New stUsrFile(0)
         For i As Integer = 0 To usr.dat.Length - 1
@@ -70,6 +85,9 @@ Public Module SecureRecordData
         Next
         Txt(usr.dat(0).user, User)
         Txt(usr.dat(0).pass, Pass)
+        Txt(usr.dat(1).user, Guest)
+        Txt(usr.dat(1).pass, GuestPass)
+        usr.dat(1).usrlevel = &H1000000UI   ' 1, big-endian
         Dim b() As Byte = ToBytes(usr)
         Dim crc As UShort = CrcModule.CalcCrcValue(b, 0, b.Length - 4)
         b(b.Length - 2) = CByte(crc >> 8)
@@ -80,18 +98,23 @@ Public Module SecureRecordData
         File.WriteAllBytes(fpath, b)
     End Sub
 
-    ''' <summary>security_log.dat with one entry (User, "LOGIN" at RunTime); its CRC field (read by
-    ''' nothing) is filled like the .secm's.</summary>
-    Public Sub WriteSecLog(ByVal fpath As String)
+    ''' <summary>security_log.dat with one entry (User, "LOGIN" at RunTime), or one per message of
+    ''' msgs (entry i at RunTime + i days, the last the newest); its CRC field (read by nothing) is
+    ''' filled like the .secm's.</summary>
+    Public Sub WriteSecLog(ByVal fpath As String, ByVal ParamArray msgs() As String)
+        If msgs.Length = 0 Then msgs = {"LOGIN"}
         Dim lg As New stSecLog(0)
         lg.hed = NewHead()
         For i As Integer = 0 To lg.dat.Length - 1
             lg.dat(i) = New stSecRec(0)
         Next
-        lg.subhed.rcnt = 1
-        lg.dat(0).rectime = CUInt(PublicModule.ToUnixTime(RunTime))
-        Txt(lg.dat(0).user, User)
-        Txt(lg.dat(0).msg, "LOGIN")
+        lg.subhed.rcnt = CUInt(msgs.Length)
+        lg.subhed.eidx = msgs.Length - 1
+        For i As Integer = 0 To msgs.Length - 1
+            lg.dat(i).rectime = CUInt(PublicModule.ToUnixTime(RunTime.AddDays(i)))
+            Txt(lg.dat(i).user, User)
+            Txt(lg.dat(i).msg, msgs(i))
+        Next
         Dim b() As Byte = ToBytes(lg)
         Swap32(b, 72, 76, 80)
         For i As Integer = 0 To lg.dat.Length - 1
