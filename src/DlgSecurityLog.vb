@@ -462,6 +462,7 @@ Public Class DlgSecurityLog
     Private Sub PrintDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         '総ページ数を取得
         printPage = SecLogPage(PrintDoc)
+        If Not CType(sender, Printing.PrintDocument).PrintController.IsPreview Then SetPrintPageUnit(e.Graphics)
 
         Dim rect As Rectangle = e.MarginBounds
         Dim bmp As New Bitmap(rect.Width, rect.Height)

@@ -129,6 +129,7 @@ Partial Public Class FormRecord
     Private Sub PrintSecLogDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         ' Recomputed on every page because the footer shows the total.
         PrintPageMax = SecLogPage(PrintDoc)
+        If Not CType(sender, Printing.PrintDocument).PrintController.IsPreview Then SetPrintPageUnit(e.Graphics)
         'Graphicsオブジェクトを作成する
         Dim drawingArea As Rectangle = e.MarginBounds
         Dim drawImage As New Bitmap(drawingArea.Width, drawingArea.Height)
