@@ -3,9 +3,9 @@
 # Printing tests need a printer: the cups-pdf printer "PDF" is started when it is missing.
 set -e
 cd "$(dirname "$0")/.."
+pgrep -x cupsd >/dev/null || cupsd
+for i in $(seq 40); do lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 0.25; done
 if ! lpstat -d 2>/dev/null | grep -q PDF; then
-  pgrep -x cupsd >/dev/null || cupsd
-  sleep 1
   lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd
   lpadmin -d PDF
 fi
