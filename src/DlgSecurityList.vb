@@ -529,10 +529,7 @@ Public Class DlgSecurityList
         End Select
 
         If cellColor = Color.White Then     'CRCチェックからの条件判別がor付近された場合
-            ' orgend is the stop time as ConvToDate's Date turned to text; no stop time is Date(0),
-            ' which prints as its time only ("0:00:00" in ja-JP, "12:00:00 AM" in en-US).
-            Dim oe As Date
-            If Date.TryParse(sl.orgend, Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.NoCurrentDateDefault, oe) AndAlso oe = New Date(0) Then 'データがエラーであれば
+            If IsNoStopTime(sl.orgend) Then                           'データがエラーであれば
                 Dim cnt As Integer = 0
                 For i As Integer = 0 To sl.siginf.Length - 1            '署名作業が行われているか確認
                     If sl.siginf(i).sts <> 0 Then

@@ -578,10 +578,7 @@ Partial Public Class FormRecord
                     Dim msgExc As String = GetXmlMsg(PublicDefine.gCulture, "msg", 29)
                     If MsgBoxEx(Me, msgExc, MsgBoxStyle.Question + MsgBoxStyle.OkCancel, "") = Windows.Forms.DialogResult.OK Then
                         Dim rslt = True
-                        ' orgend is ConvToDate's Date as text; no end time is Date(0), which prints
-                        ' as its time only ("0:00:00" in ja-JP, "12:00:00 AM" in en-US).
-                        Dim oe As Date
-                        If Date.TryParse(orgend, Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.NoCurrentDateDefault, oe) AndAlso oe = New Date(0) Then   '終わり時刻が無指定の場合
+                        If IsNoStopTime(orgend) Then   '終わり時刻が無指定の場合
                             msgExc = GetXmlMsg(PublicDefine.gCulture, "msg", 45)
                             If MsgBoxEx(Me, msgExc, MsgBoxStyle.Question + MsgBoxStyle.OkCancel, "") <> Windows.Forms.DialogResult.OK Then
                                 rslt = False

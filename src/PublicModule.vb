@@ -137,6 +137,15 @@ Module PublicModule
     End Function
 
 
+    ''' <summary>
+    ''' True when orgend, a stop time that ConvToDate gave and that was turned to text, is no stop
+    ''' time: Date(0), which prints as its time only ("0:00:00" in ja-JP, "12:00:00 AM" in en-US).
+    ''' </summary>
+    Function IsNoStopTime(ByVal orgend As String) As Boolean
+        Dim oe As Date
+        Return Date.TryParse(orgend, Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.NoCurrentDateDefault, oe) AndAlso oe = New Date(0)
+    End Function
+
     Function ConvToDate(ByRef barray As Byte()) As Date
         Dim today As Date
         Try
