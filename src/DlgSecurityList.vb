@@ -579,18 +579,16 @@ Public Class DlgSecurityList
         End If
 
         '測定開始時間
-        If DateDiff(DateInterval.Hour, dtpPriodStart.Value, CDate(SecList(idx).recstr)) <= 0 Then
-            ' The start must lie at least one whole hour after dtpPriodStart.Value. With the
-            ' picker at midnight, a record from 00:30 that day is hidden and one from 01:00 is
-            ' shown. recstr has to convert with CDate.
+        If DateDiff(DateInterval.Second, dtpPriodStart.Value.Date, CDate(SecList(idx).recstr)) < 0 Then
+            ' A record that starts before the first chosen day is hidden. recstr has to convert
+            ' with CDate.
             Return -1
         End If
 
         '測定終了時間
-        If DateDiff(DateInterval.Hour, DateAdd(DateInterval.Minute, 1439, dtpPriodEnd.Value), CDate(SecList(idx).recend)) >= 0 Then
-            ' The limit is the end date plus 1439 minutes, which is 23:59 that day, and a record
-            ' must end at least an hour before it. A record ending 22:59 on the end date is shown;
-            ' one ending 23:30 is hidden.
+        If DateDiff(DateInterval.Second, DateAdd(DateInterval.Day, 1, dtpPriodEnd.Value.Date), CDate(SecList(idx).recend)) >= 0 Then
+            ' The limit is the midnight after the end date: a record ending 23:59:59 on the end
+            ' date is shown; one ending at that midnight or later is hidden.
             Return -1
         End If
 

@@ -576,7 +576,7 @@ Partial Public Class FormRecord
 
 						CSVdata.Append(Format(.chid, "00"))
 						CSVdata.Append(brk)
-						CSVdata.Append("""" & .dat & """")
+						CSVdata.Append("""" & Replace(.dat, """", """""") & """")
 						CSVdata.AppendLine()
 
 					End If
@@ -675,9 +675,9 @@ Partial Public Class FormRecord
 						CSVdata.Append(brk)
 						'サイン有り
 						If (.sinsts <> 0) Then
-							CSVdata.Append(SetByteToStr(.user))
+							CSVdata.Append("""" & Replace(SetByteToStr(.user), """", """""") & """")
 							CSVdata.Append(brk)
-							CSVdata.Append(SetByteToStr(.optchar))
+							CSVdata.Append("""" & Replace(SetByteToStr(.optchar), """", """""") & """")
 							CSVdata.Append(brk)
 							Dim datr As Date
 							jst = FromUnixTime(.sintime)
@@ -689,7 +689,7 @@ Partial Public Class FormRecord
 							Else
 								CSVdata.Append(brk)
 							End If
-							CSVdata.Append(SetByteToStr(.msg))
+							CSVdata.Append("""" & Replace(SetByteToStr(.msg), """", """""") & """")
 							CSVdata.Append(brk)
 						End If
 					End With
@@ -705,9 +705,9 @@ Partial Public Class FormRecord
 						CSVdata.Append(brk)
 						'サイン有り
 						If (.sinsts <> 0) Then
-							CSVdata.Append(SetByteToStr(.user))
+							CSVdata.Append("""" & Replace(SetByteToStr(.user), """", """""") & """")
 							CSVdata.Append(brk)
-							CSVdata.Append(SetByteToStr(.optchar))
+							CSVdata.Append("""" & Replace(SetByteToStr(.optchar), """", """""") & """")
 							CSVdata.Append(brk)
 							Dim datr As Date
 							jst = FromUnixTime(.sintime)
@@ -717,7 +717,7 @@ Partial Public Class FormRecord
 							Else
 								CSVdata.Append(brk)
 							End If
-							CSVdata.Append(SetByteToStr(.msg))
+							CSVdata.Append("""" & Replace(SetByteToStr(.msg), """", """""") & """")
 							CSVdata.Append(brk)
 						End If
 					End With

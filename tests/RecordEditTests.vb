@@ -165,6 +165,13 @@ Public Class RecordEditTests
             fs.WriteByte(5)
         End Using
         Dim frm As FormRecord = Open(dm)
+        frm.CurPos(0) = 30
+        Using ModalHelper.Handle(Of DlgInputCmt)(Sub(d)
+                                                      d.TextCmt.Text = "VALVE ""V2"", OPEN"
+                                                      d.DialogResult = DialogResult.OK
+                                                  End Sub)
+            main.MenuCmtSet.PerformClick()
+        End Using
         Dim csv As String = Path.Combine(dir, "out.csv")
         frm.ConvDataToCSV(csv, 1, 0, frm.GetStEdTime(0), frm.GetStEdTime(1))   'MenuFileCsv の SaveFileDialog の先
 
@@ -177,7 +184,8 @@ Public Class RecordEditTests
         Assert.Equal("2024/01/02,03:04:10,000,      10,    10.5,      20,      10,   99.90", rows(10))
         Assert.Contains(File.ReadAllLines(Path.Combine(dir, "out_dme.csv"), enc), Function(l) l.EndsWith("""" & RecordData.EvtMsgs(0) & """"))
         Dim cmt() As String = File.ReadAllLines(Path.Combine(dir, "out_dmc.csv"), enc)
-        Assert.Equal("2024/01/02,03:06:00.0,02,""" & RecordData.CmtText(1) & """", cmt.Last())
+        Assert.Contains("2024/01/02,03:06:00.0,02,""" & RecordData.CmtText(1) & """", cmt)
+        Assert.Equal("2024/01/02,03:04:30.0,01,""VALVE """"V2"""", OPEN""", cmt.Last())
         Assert.False(File.Exists(Path.Combine(dir, "out_dms.csv")))
     End Sub
 End Class

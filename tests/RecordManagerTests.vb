@@ -39,9 +39,9 @@ Public Class RecordManagerTests
         Next
         Patch(SecureRecordData.WriteMedia(media, "002"), 304, 1)                ' signer 1: Reviewed
         Dim s3 As String = SecureRecordData.WriteMedia(media, "003")
-        Patch(s3, 60, 24, 3, 5, 8, 0, 0)                                       ' update
-        Patch(s3, 130, 24, 3, 5, 5, 6, 7)                                      ' start
-        Patch(s3, 136, 24, 3, 5, 8, 0, 0)                                      ' stop
+        Patch(s3, 60, 24, 3, 5, 23, 30, 0)                                     ' update
+        Patch(s3, 130, 24, 3, 5, 0, 30, 0)                                     ' start
+        Patch(s3, 136, 24, 3, 5, 23, 30, 0)                                    ' stop
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -151,9 +151,10 @@ Public Class RecordManagerTests
         dlg.TextBatchInf.Text = "lot  A"
         dlg.FilterAccept_Button.PerformClick()
         Assert.Equal({"001"}, Shown())
-        ' Period: records started after 2024/3/5.
+        ' Period: 2024/3/5 alone holds 003 (00:30 to 23:30).
         dlg.FilterClear_Button.PerformClick()
         dlg.dtpPriodStart.Value = New Date(2024, 3, 5)
+        dlg.dtpPriodEnd.Value = New Date(2024, 3, 5)
         dlg.FilterAccept_Button.PerformClick()
         Assert.Equal({"003"}, Shown())
         ' Signature state: signer 1 pending.

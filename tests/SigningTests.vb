@@ -20,6 +20,7 @@ Public Class SigningTests
     Private ReadOnly media As String = Path.Combine(tmp, "media")
     Private ReadOnly fda As String = Path.Combine(tmp, "fda")
     Private ReadOnly main As FormMain = Ex.SecViewer.My.MyProject.Forms.FormMain
+    Private Const Reason As String = "QA ok, ""lot 12"""
 
     Public Sub New()
         ' en-US prints a record without stop time as "12:00:00 AM", not "0:00:00".
@@ -95,7 +96,7 @@ Public Class SigningTests
                                               ElseIf TypeOf f Is DlgSecuritySingSetting Then
                                                   Dim d As DlgSecuritySingSetting = CType(f, DlgSecuritySingSetting)
                                                   d.ComboSingSts.SelectedIndex = 0
-                                                  d.TextMsg.Text = "CHECKED"
+                                                  d.TextMsg.Text = Reason
                                                   d.OK_Button.PerformClick()
                                               End If
                                           End Sub)
@@ -125,8 +126,13 @@ Public Class SigningTests
             Assert.Equal(SignStsTable(1), .Cells(1).Value)
             Assert.Equal(SecureRecordData.User, .Cells(2).Value)
             Assert.NotEqual("", CStr(.Cells(4).Value))
-            Assert.Equal("CHECKED", .Cells(5).Value)
+            Assert.Equal(Reason, .Cells(5).Value)
         End With
+        ' The signature CSV quotes the user and the reason.
+        Dim csv As String = Path.Combine(tmp, "sig.csv")
+        frm.ConvDataToCSV(csv, 1, 0, frm.GetStEdTime(0), frm.GetStEdTime(1))
+        Assert.Contains(File.ReadAllLines(Path.Combine(tmp, "sig_dms.csv"), Text.Encoding.GetEncoding(932)),
+                        Function(l) l.Contains(",""" & SecureRecordData.User & """,") AndAlso l.EndsWith(",""QA ok, """"lot 12"""""","))
         frm.Close()
         ' The record manager's list (SecList.mng) names the signer.
         Dim dlg As DlgSecurityList = Manager()
