@@ -24,6 +24,8 @@ Public Class FormMain
         End Try
 
         InitializeComponent()
+        'Mono は空の ToolStripTextBox を最初の配置で 1 px にしてしまう(FormMain.resx の幅 40 px)
+        TstZoom.Control.MinimumSize = New Size(40, 0)
     End Sub
 
     Private Sub FormMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -258,8 +260,9 @@ Public Class FormMain
     End Sub
 
     Private Sub TscZoomY_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TscZoomY.SelectedIndexChanged
-        '画面切替時のコードからの変更では再描画しない
-        If TscZoomY.Selected Then SetZoomY(TscZoomY.SelectedIndex)
+        '画面切替時のコードからの変更(表示中の倍率と同じ)では再描画しない
+        Dim frm As FormRecord = ActiveRecord()
+        If frm IsNot Nothing AndAlso TscZoomY.SelectedIndex >= 0 AndAlso frm.zoomY <> ZoomYTbl(TscZoomY.SelectedIndex) Then SetZoomY(TscZoomY.SelectedIndex)
     End Sub
 
     Private Sub SetZoomY(ByVal idx As Integer)

@@ -143,8 +143,8 @@ Partial Public Class FormRecord
         '--- グラフ領域 ---
         Dim GRID_PEN As Pen = New System.Drawing.Pen(OPT_GRID_CL)
         Dim TEXT_FONT As Font = New Font("ＭＳ ゴシック", 9.0!)
-        Sttime = fDispRec(st).rectime     'データ抜粋レコードの始点時刻
-        Edtime = fDispRec(ed).rectime     'データ抜粋レコードの終点時刻
+        Sttime = fDispRec(st).rectime.AddMilliseconds(fDispRec(st).msec * 100)     'データ抜粋レコードの始点時刻
+        Edtime = fDispRec(ed).rectime.AddMilliseconds(fDispRec(ed).msec * 100)     'データ抜粋レコードの終点時刻
         ' tmp is the width reserved for one label. With reccyc=1 the labels carry milliseconds, so
         ' the wider time pattern is measured.
         If fLink.reccyc = 1 Then
@@ -232,10 +232,10 @@ Partial Public Class FormRecord
                     Do
                         no += 1
                         btm = DateAdd(dInterval(i), no * span, item2)     'グラフ枠の間隔の境界
-                        ' A grid line's position is its fraction of the elapsed seconds times LP.
-                        ' Lines at or before the start are skipped, and the count goes on until
-                        ' one reaches LP.
-                        off = DateDiff(DateInterval.Second, Sttime, btm) / DateDiff(DateInterval.Second, Sttime, Edtime)
+                        ' A grid line's position is its fraction of the elapsed time (with
+                        ' milliseconds) times LP. Lines at or before the start are skipped, and the
+                        ' count goes on until one reaches LP.
+                        off = (btm - Sttime).TotalMilliseconds / (Edtime - Sttime).TotalMilliseconds
                         off *= LP
                         If off > 0 Then
                             If off < LP Then

@@ -263,9 +263,10 @@ Partial Public Class FormRecord
             DispInstData()
             .PBar.Value = 6
             If SecMode Then DispSingData()
-            ' Tab indexes are positional. Tabs removed above for rectyp 2 or non-secure data
-            ' change which page index 2 refers to.
-            TabEvt.SelectedIndex = 2 '' 最初はコメントタブに見せる
+            ' Main records show page 2 (all events); rectyp 2 keeps no such page and shows the
+            ' comment page. -1 first, so that Mono shows it also when it already holds index 0.
+            If fLink.rectyp = 2 Then TabEvt.SelectedIndex = -1
+            TabEvt.SelectedIndex = If(fLink.rectyp = 2, TabEvt.TabPages.IndexOf(TPageCmt), 2) '' 最初はコメントタブに見せる
             .PBar.Value = 7
             ''便宜上、Button初期押下でグラフ描画する
             RadioGrp(0).PerformClick()

@@ -798,10 +798,10 @@ Partial Public Class FormRecord
         max = CSng(Fix(CSng(Me.RecCnt / Me.PicGraph.Width) * 10.0)) / 10
         max = CSng(Format(max, "#0.0"))
 
-        rate = CSng(System.Math.Max(0.1, rate))
-        ' Min runs last, so when that bound is below 0.1 it wins. 50 records on 800 pixels allow
-        ' only 0.0.
+        ' Max runs last, so the rate stays at least 0.1 also when the record is shorter than a
+        ' tenth of the graph width.
         rate = System.Math.Min(max, rate)
+        rate = CSng(System.Math.Max(0.1, rate))
         Me.zoomRate = rate
 
         Me.DrawPicGraph()

@@ -627,8 +627,8 @@ Partial Public Class FormRecord
         Try
             ' st and ed must be valid indices into fDispRec. Otherwise the catch shows the error
             ' and no time labels are drawn.
-            stime = fDispRec(st).rectime
-            etime = fDispRec(ed).rectime
+            stime = fDispRec(st).rectime.AddMilliseconds(fDispRec(st).msec * 100)
+            etime = fDispRec(ed).rectime.AddMilliseconds(fDispRec(ed).msec * 100)
             '
             If zoomX = 0 Then
                 ' xwz is the pixel width the records actually cover, one pixel per record in
@@ -709,9 +709,9 @@ Partial Public Class FormRecord
                         While True
                             j = j + 1
                             dbuf = DateAdd(dInterval(i), j * cnt1, bdate)
-                            ' The position is the share of whole seconds elapsed between start and
-                            ' end, scaled to the covered width.
-                            xp = (DateDiff(DateInterval.Second, stime, dbuf) / DateDiff(DateInterval.Second, stime, etime))
+                            ' The position is the share of the time (with milliseconds) elapsed
+                            ' between start and end, scaled to the covered width.
+                            xp = (dbuf - stime).TotalMilliseconds / (etime - stime).TotalMilliseconds
                             xp = xp * xwz
                             If xp > 0 Then
                                 If xp < xwz Then

@@ -59,6 +59,20 @@ Public Class RecordEditTests
             Assert.Single(h.Messages)
         End Using
         Assert.Equal({RecordData.CmtText(0), RecordData.CmtText(1)}, CmtTexts(frm))
+
+        ' Another comment at the same record, edited in the list, keeps the edit.
+        Using ModalHelper.Handle(Of DlgInputCmt)(Sub(d)
+                                                      d.TextCmt.Text = "NEW2"
+                                                      d.DialogResult = DialogResult.OK
+                                                  End Sub)
+            main.MenuCmtSet.PerformClick()
+        End Using
+        frm.DgvCmt.CurrentCell = frm.DgvCmt.Item(2, Array.IndexOf(CmtTexts(frm), "NEW2"))
+        frm.DgvCmt.BeginEdit(True)
+        frm.DgvCmt.EditingControl.Text = "EDITED"
+        frm.DgvCmt.EndEdit()
+        Dim listed = CType(Priv(frm, "fDispCmt"), Array).Cast(Of Object)().Where(Function(c) CInt(c.flg) = 1).Select(Function(c) CStr(c.dat))
+        Assert.Contains("EDITED", listed)
     End Sub
 
     <Fact>

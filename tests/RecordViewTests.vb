@@ -97,6 +97,21 @@ Public Class RecordViewTests
         Assert.Equal("2024/01/02 03:04:00.000", frm.GrpCur.Text)
         Dim row = frm.DgvInst.Rows(115).Cells.Cast(Of DataGridViewCell).Select(Function(c) Trim(CStr(c.Value))).ToArray()
         Assert.Equal({"2024/01/02 03:04:11.500", "115", "", "38.5"}, row.Take(4).ToArray())
+        ' Only the comment page is left, and it is the one shown.
+        Assert.True(frm.TPageCmt.Visible)
+        ' Select 5 (03:04:00.500) .. 195 (03:04:19.500): the 03:04:10 grid line is at 9.5 / 19.
+        main.TbarZoomSel.PerformClick()
+        Mouse(frm.PicGraph, "OnMouseDown", 5) : Mouse(frm.PicGraph, "OnMouseMove", 195) : Mouse(frm.PicGraph, "OnMouseUp", 195)
+        Dim bmp As Bitmap = CType(frm.PicGraph.Image, Bitmap)
+        Dim grid = Function(x As Integer) Enumerable.Range(0, bmp.Height).Count(Function(y) bmp.GetPixel(x, y).ToArgb() = Color.Silver.ToArgb()) > bmp.Height \ 2
+        Assert.True(grid(CInt(bmp.Width * 9.5 / 19)))
+        ' Manual zoom on a graph wider than ten records a pixel: the rate stays at least 0.1.
+        frm.PicGraph.Width = 10 * frm.RecCnt + 100
+        Using h = ModalHelper.Answer(DialogResult.OK)
+            ZoomManual("0.5")
+            Assert.Empty(h.Messages)
+        End Using
+        Assert.Equal(0.1F, frm.zoomRate)
     End Sub
 
     <Fact>
