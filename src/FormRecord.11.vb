@@ -20,7 +20,7 @@ Partial Public Class FormRecord
 
         PrintDoc = New Printing.PrintDocument
         AddHandler PrintDoc.PrintPage, AddressOf PrintDoc_PrintPage
-        PrintDoc.DefaultPageSettings = PageSet
+        PrintDoc.DefaultPageSettings = PageSet.Clone()
         PrintDoc.DefaultPageSettings.Landscape = True
         PrintDoc.PrintController = New Printing.StandardPrintController
 
@@ -278,11 +278,11 @@ Partial Public Class FormRecord
 
             ' イメージの外側を白く塗る
             Dim pageArea As Rectangle = e.PageBounds
-            ' Xor of page and image leaves only the page outside the image, so anything drawn past
-            ' the margins is painted over. The +1 keeps the frame line drawn at G_WD + 1.
+            ' Excluding the image leaves only the page outside it, so anything drawn past the
+            ' margins is painted over. The +1 keeps the frame line drawn at G_WD + 1.
             Dim imageArea As New Rectangle(e.MarginBounds.Left, e.MarginBounds.Top, imgPrint.Width + 1, imgPrint.Height + 1)
             Dim r As Region = New Region(pageArea)
-            r.Xor(imageArea)
+            r.Exclude(imageArea)
             g.FillRegion(Brushes.White, r)
         Catch ex As Exception
             MsgBoxEx(Me, ex.Message, MsgBoxStyle.Critical, "")

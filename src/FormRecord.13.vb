@@ -245,12 +245,12 @@ Partial Public Class FormRecord
             ' 用紙余白外印刷領域のクリア
             ResetPrintTransform(gr)
             ' Paints everything outside the margin rectangle white so that drawing which ran past
-            ' the margins does not print. XOR with a rectangle inside the page leaves only the
+            ' the margins does not print. Excluding a rectangle inside the page leaves only the
             ' border strip.
             Dim rct As New System.Drawing.Region(e.PageBounds)
             Dim rct2 As New System.Drawing.Rectangle(e.MarginBounds.Left, e.MarginBounds.Top, _
                                                     imgPrint.Width + 1, imgPrint.Height + 1)
-            rct.Xor(rct2)
+            rct.Exclude(rct2)
             gr.FillRegion(Brushes.White, rct)
 
         Catch ex As Exception
@@ -391,9 +391,10 @@ Partial Public Class FormRecord
                 End If
             Next
             ' Each row block holds row - 1 records, and the block index is floor((CurrentPage - 1)
-            ' / cstep). For example, with 20 rows per page, cstep 3 and page 5, floor(4 / 3) = 1,
-            ' so drawing starts at record 20.
-            bakLineIdx = CInt((row - 1) * CUInt(System.Math.Floor((CurrentPage - 1) / cstep)))
+            ' / cstep), counted from the first record of the range. For example, with 20 rows per
+            ' page, cstep 3 and page 5, floor(4 / 3) = 1, so drawing starts 20 records after it.
+            bakLineIdx = Array.FindIndex(fDispRec, Function(r) DateDiff(DateInterval.Second, PrintstTim, r.rectime) >= 0) + _
+                CInt((row - 1) * CUInt(System.Math.Floor((CurrentPage - 1) / cstep)))
         End If
 
         ' The date column is COL_SPAN * 6 wide starting at y = 5. Each value column adds COL_SPAN

@@ -77,13 +77,14 @@ Partial Public Class FormRecord
 
         Dim pagecnt As Integer = 0
         Dim ts As TimeSpan = (ReportedTim - ReportstTim)
-        ' For a daily report, each whole day is one page and any leftover time adds one more. If
-        ' the leftover time also crosses midnight, it adds another. E.g. 10:00 on day 1 to 08:00
-        ' on day 3 is 1 day 22h, giving 2 pages; 10:00 plus 22h falls on the next date, giving 3.
+        ' For a daily report, each whole day is one page and the start date adds one more. If
+        ' the leftover time crosses midnight, it adds another. E.g. 10:00 on day 1 to 08:00 on
+        ' day 3 is 1 day 22h, giving 2 pages; 10:00 plus 22h falls on the next date, giving 3.
+        ' 06:00 to 06:00 the next day gives 2.
         If ReportType = 0 Then
             ' Dayrepot DI/DO
             pagecnt = ts.Days
-            If 0 < ts.Hours Or 0 < ts.Minutes Or 0 < ts.Seconds Then pagecnt += 1
+            pagecnt += 1
             Dim c As DateTime = ReportstTim
             c = c.AddHours(ts.Hours)
             c = c.AddMinutes(ts.Minutes)
@@ -314,7 +315,7 @@ Partial Public Class FormRecord
             ' area shows.
             Dim PrintArea As New Rectangle(e.MarginBounds.Left, e.MarginBounds.Top, _
                 imgPrint.Width + 1, imgPrint.Height + 1)
-            rg.Xor(PrintArea)
+            rg.Exclude(PrintArea)
             g.FillRegion(System.Drawing.Brushes.White, rg)
         Catch oExcept As Exception
             MsgBoxEx(Me, oExcept.Message, MsgBoxStyle.Critical, "")

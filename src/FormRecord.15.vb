@@ -509,7 +509,7 @@ Partial Public Class FormRecord
                                     Dim maxCnt As Short
                                     If ReportType = 0 Then
                                         dayTim = bakRptLineTim
-                                        If (DateDiff(DateInterval.Second, New Date(ReportstTim.Year, ReportstTim.Month, ReportstTim.Day, 0, 0, 0), New Date(dayTim.Year, dayTim.Month, dayTim.Day, 0, 0, 0)) < 0) And _
+                                        If (DateDiff(DateInterval.Second, New Date(ReportstTim.Year, ReportstTim.Month, ReportstTim.Day, 0, 0, 0), New Date(dayTim.Year, dayTim.Month, dayTim.Day, 0, 0, 0)) < 0) Or _
                                            (DateDiff(DateInterval.Second, New Date(dayTim.Year, dayTim.Month, dayTim.Day, 0, 0, 0), New Date(ReportedTim.Year, ReportedTim.Month, ReportedTim.Day, 0, 0, 0)) < 0) Then
                                             tim = ""
                                         Else
@@ -527,6 +527,8 @@ Partial Public Class FormRecord
                                                 ' ascending time order, and a record out of order
                                                 ' beyond that point is never counted.
                                                 If (DateDiff(DateInterval.Second, New Date(dayTim.Year, dayTim.Month, dayTim.Day, 0, 0, 0), New Date(fDispRec(recIdx).rectime.Year, fDispRec(recIdx).rectime.Month, fDispRec(recIdx).rectime.Day, 0, 0, 0)) = 0) Then
+                                                    ' Only records within ReportstTim to ReportedTim count, as in the monthly scans.
+                                                    If (DateDiff(DateInterval.Second, ReportstTim, fDispRec(recIdx).rectime) < 0) Or (DateDiff(DateInterval.Second, ReportedTim, fDispRec(recIdx).rectime) > 0) Then Continue For
                                                     With fLink.ch(chx_num)
                                                         Select Case k
                                                             Case 0  '最大
@@ -576,7 +578,7 @@ Partial Public Class FormRecord
                                         ' When the page starts on day 1, endTim is the last day of
                                         ' the same month. When it starts mid-month, for example
                                         ' day 15, endTim is day 14 of the next month, and records
-                                        ' from both calendar months are included.
+                                        ' from the start day to endTim are included.
                                         Dim endTim As Date = bakRptLineTim.AddMonths(1).AddDays(-1)
                                         If (DateDiff(DateInterval.Second, New Date(ReportstTim.Year, ReportstTim.Month, 1, 0, 0, 0), New Date(dayTim.Year, dayTim.Month, 1, 0, 0, 0)) < 0) Or _
                                            (DateDiff(DateInterval.Second, New Date(dayTim.Year, dayTim.Month, 1, 0, 0, 0), New Date(ReportedTim.Year, ReportedTim.Month, 1, 0, 0, 0)) < 0) Then
@@ -593,8 +595,8 @@ Partial Public Class FormRecord
                                                 ' month is compared.
                                                 If (DateDiff(DateInterval.Second, ReportstTim, fDispRec(recIdx).rectime) >= 0) And _
                                                    (DateDiff(DateInterval.Second, ReportedTim, fDispRec(recIdx).rectime) <= 0) Then
-                                                    If (DateDiff(DateInterval.Second, New Date(dayTim.Year, dayTim.Month, 1, 0, 0, 0), New Date(fDispRec(recIdx).rectime.Year, fDispRec(recIdx).rectime.Month, 1, 0, 0, 0)) = 0) Or _
-                                                       (DateDiff(DateInterval.Second, New Date(endTim.Year, endTim.Month, 1, 0, 0, 0), New Date(fDispRec(recIdx).rectime.Year, fDispRec(recIdx).rectime.Month, 1, 0, 0, 0)) = 0) Then
+                                                    If (DateDiff(DateInterval.Day, dayTim.Date, fDispRec(recIdx).rectime.Date) >= 0) And _
+                                                       (DateDiff(DateInterval.Day, fDispRec(recIdx).rectime.Date, endTim.Date) >= 0) Then
                                                         With fLink.ch(chx_num)
                                                             Select Case k
                                                                 Case 0  '最大
@@ -653,12 +655,13 @@ Partial Public Class FormRecord
                                             ' no record matches, giving a blank cell.
                                             Dim minDat As Short = 32767
                                             Dim minCnt As Short = 0
-                                            If (DateDiff(DateInterval.Second, New Date(ReportstTim.Year, ReportstTim.Month, ReportstTim.Day, 0, 0, 0), New Date(dayTim.Year, dayTim.Month, dayTim.Day, 0, 0, 0)) < 0) And _
+                                            If (DateDiff(DateInterval.Second, New Date(ReportstTim.Year, ReportstTim.Month, ReportstTim.Day, 0, 0, 0), New Date(dayTim.Year, dayTim.Month, dayTim.Day, 0, 0, 0)) < 0) Or _
                                                (DateDiff(DateInterval.Second, New Date(dayTim.Year, dayTim.Month, dayTim.Day, 0, 0, 0), New Date(ReportedTim.Year, ReportedTim.Month, ReportedTim.Day, 0, 0, 0)) < 0) Then
                                                 tim = ""
                                             Else
                                                 For recIdx As Integer = bakRptRecIdx To fDispRec.Length - 1
                                                     If (DateDiff(DateInterval.Second, New Date(dayTim.Year, dayTim.Month, dayTim.Day, 0, 0, 0), New Date(fDispRec(recIdx).rectime.Year, fDispRec(recIdx).rectime.Month, fDispRec(recIdx).rectime.Day, 0, 0, 0)) = 0) Then
+                                                        If (DateDiff(DateInterval.Second, ReportstTim, fDispRec(recIdx).rectime) < 0) Or (DateDiff(DateInterval.Second, ReportedTim, fDispRec(recIdx).rectime) > 0) Then Continue For
                                                         With fLink.ch(chx_num)
                                                             If minDat >= fDispRec(recIdx).dat(.ridx, 0) Then
                                                                 minDat = fDispRec(recIdx).dat(.ridx, 0)
@@ -690,8 +693,8 @@ Partial Public Class FormRecord
                                                     Dim lastDay As Integer
                                                     If (DateDiff(DateInterval.Second, ReportstTim, fDispRec(recIdx).rectime) >= 0) And _
                                                        (DateDiff(DateInterval.Second, ReportedTim, fDispRec(recIdx).rectime) <= 0) Then
-                                                        If (DateDiff(DateInterval.Second, New Date(dayTim.Year, dayTim.Month, 1, 0, 0, 0), New Date(fDispRec(recIdx).rectime.Year, fDispRec(recIdx).rectime.Month, 1, 0, 0, 0)) = 0) Or _
-                                                           (DateDiff(DateInterval.Second, New Date(endTim.Year, endTim.Month, 1, 0, 0, 0), New Date(fDispRec(recIdx).rectime.Year, fDispRec(recIdx).rectime.Month, 1, 0, 0, 0)) = 0) Then
+                                                        If (DateDiff(DateInterval.Day, dayTim.Date, fDispRec(recIdx).rectime.Date) >= 0) And _
+                                                           (DateDiff(DateInterval.Day, fDispRec(recIdx).rectime.Date, endTim.Date) >= 0) Then
                                                             With fLink.ch(chx_num)
                                                                 If minDat >= fDispRec(recIdx).dat(.ridx, 0) Then
                                                                     minDat = fDispRec(recIdx).dat(.ridx, 0)
@@ -778,7 +781,7 @@ Partial Public Class FormRecord
                                 Dim lineTim As Date
                                 If ReportType = 0 Then
                                     lineTim = bakRptLineTim.AddHours(n)
-                                    If (DateDiff(DateInterval.Second, New Date(ReportstTim.Year, ReportstTim.Month, ReportstTim.Day, 0, 0, 0), New Date(lineTim.Year, lineTim.Month, lineTim.Day, 0, 0, 0)) < 0) And _
+                                    If (DateDiff(DateInterval.Second, New Date(ReportstTim.Year, ReportstTim.Month, ReportstTim.Day, 0, 0, 0), New Date(lineTim.Year, lineTim.Month, lineTim.Day, 0, 0, 0)) < 0) Or _
                                        (DateDiff(DateInterval.Second, New Date(lineTim.Year, lineTim.Month, lineTim.Day, 0, 0, 0), New Date(ReportedTim.Year, ReportedTim.Month, ReportedTim.Day, 0, 0, 0)) < 0) Then
                                         tim = ""
                                     Else
@@ -792,6 +795,7 @@ Partial Public Class FormRecord
                                             ' Daily rows match records by calendar hour. Minutes
                                             ' and seconds are dropped from both sides.
                                             If (DateDiff(DateInterval.Second, New Date(lineTim.Year, lineTim.Month, lineTim.Day, lineTim.Hour, 0, 0), New Date(fDispRec(recIdx).rectime.Year, fDispRec(recIdx).rectime.Month, fDispRec(recIdx).rectime.Day, fDispRec(recIdx).rectime.Hour, 0, 0)) = 0) Then
+                                                If (DateDiff(DateInterval.Second, ReportstTim, fDispRec(recIdx).rectime) < 0) Or (DateDiff(DateInterval.Second, ReportedTim, fDispRec(recIdx).rectime) > 0) Then Continue For
                                                 ' Only the first record matched on this page is
                                                 ' stored. Every later scan, including the Total row
                                                 ' drawn after all data rows, starts from that index
@@ -942,12 +946,13 @@ Partial Public Class FormRecord
                                         lineTim = bakRptLineTim.AddHours(n)
                                         Dim minDat As Short = 32767
                                         Dim minCnt As Short = 0
-                                        If (DateDiff(DateInterval.Second, New Date(ReportstTim.Year, ReportstTim.Month, ReportstTim.Day, 0, 0, 0), New Date(lineTim.Year, lineTim.Month, lineTim.Day, 0, 0, 0)) < 0) And _
+                                        If (DateDiff(DateInterval.Second, New Date(ReportstTim.Year, ReportstTim.Month, ReportstTim.Day, 0, 0, 0), New Date(lineTim.Year, lineTim.Month, lineTim.Day, 0, 0, 0)) < 0) Or _
                                            (DateDiff(DateInterval.Second, New Date(lineTim.Year, lineTim.Month, lineTim.Day, 0, 0, 0), New Date(ReportedTim.Year, ReportedTim.Month, ReportedTim.Day, 0, 0, 0)) < 0) Then
                                             tim = ""
                                         Else
                                             For recIdx As Integer = bakRptRecIdx To fDispRec.Length - 1
                                                 If (DateDiff(DateInterval.Second, New Date(lineTim.Year, lineTim.Month, lineTim.Day, lineTim.Hour, 0, 0), New Date(fDispRec(recIdx).rectime.Year, fDispRec(recIdx).rectime.Month, fDispRec(recIdx).rectime.Day, fDispRec(recIdx).rectime.Hour, 0, 0)) = 0) Then
+                                                    If (DateDiff(DateInterval.Second, ReportstTim, fDispRec(recIdx).rectime) < 0) Or (DateDiff(DateInterval.Second, ReportedTim, fDispRec(recIdx).rectime) > 0) Then Continue For
                                                     With fLink.ch(chx_num)
                                                         If minDat >= fDispRec(recIdx).dat(.ridx, 0) Then
                                                             minDat = fDispRec(recIdx).dat(.ridx, 0)

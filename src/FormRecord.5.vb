@@ -509,10 +509,10 @@ Partial Public Class FormRecord
             Dim graphP As System.Drawing.Rectangle
             graphP = New System.Drawing.Rectangle(e.MarginBounds.Left, e.MarginBounds.Top, imgPrint.Width + 1, imgPrint.Height + 1)
 
-            ' Xor of the page with the graph rectangle leaves everything outside the margin area
-            ' plus one pixel. That area is then filled white.
+            ' The page without the graph rectangle is everything outside the margin area plus one
+            ' pixel. That area is then filled white.
             smask = New System.Drawing.Region(prnP)
-            smask.Xor(graphP)
+            smask.Exclude(graphP)
 
             g.FillRegion(System.Drawing.Brushes.White, smask)
         Catch ex As Exception

@@ -113,12 +113,13 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub InstantValuesPrintEveryRecordOncePerChannel()
-        OpenRecord()
+    Public Sub InstantValuesPrintEveryRecordOfTheRangeOncePerChannel()
+        Dim frm As FormRecord = OpenRecord()
         Try
             Dim dlgPages As String = Nothing
             Using ModalHelper.Handle(Of DlgInstValue)(Sub(d)
                                                           d.NudColumn.Value = 1   ' one channel per page: CH1 and CH2 pages alternate
+                                                          d.TimePick1.Value = RecordData.Base.AddSeconds(60)   ' from record 60
                                                           dlgPages = d.LblPrintPages.Text
                                                           d.OK_Button.PerformClick()
                                                       End Sub)
@@ -126,6 +127,8 @@ Public Class PrintTests
             End Using
             Dim n As Integer = CInt(dlgPages.Split(" "c)(0))
             Assert.Equal("/ " & n, Preview().LblPageMax.Text)
+            ' The preview counts its row blocks from the range's first record, as printing does.
+            Assert.Equal(60, GetType(FormRecord).GetField("bakLineIdx", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm))
             Dim msgs As New List(Of String)
             Dim pages() As String = PrintFromPreview(Preview(), msgs)
             Assert.Contains(n & " page(s)", msgs.Last())
@@ -133,10 +136,10 @@ Public Class PrintTests
             ' Each row is "date time value"; the CH1 pages hold i and the CH2 pages i + 0.5.
             For c As Integer = 0 To 1
                 Dim rows = pages.Where(Function(p, k) k Mod 2 = c).SelectMany(Function(p) Regex.Matches(p, "(\d{4}/\d\d/\d\d \d\d:\d\d:\d\d) +([\d.]+)").Cast(Of Match)()).ToList()
-                Assert.Equal(200, rows.Count)
-                For i As Integer = 0 To 199
-                    Assert.Equal(RecordData.Base.AddSeconds(i).ToString("yyyy/MM/dd HH:mm:ss"), rows(i).Groups(1).Value)
-                    Assert.Equal(If(c = 0, CStr(i), i & ".5"), rows(i).Groups(2).Value)
+                Assert.Equal(140, rows.Count)
+                For i As Integer = 60 To 199
+                    Assert.Equal(RecordData.Base.AddSeconds(i).ToString("yyyy/MM/dd HH:mm:ss"), rows(i - 60).Groups(1).Value)
+                    Assert.Equal(If(c = 0, CStr(i), i & ".5"), rows(i - 60).Groups(2).Value)
                 Next
             Next
         Finally
@@ -145,24 +148,42 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub DailyReportPrintsHourlyMaxMinAverage()
-        OpenRecord()
+    Public Sub ReportsPrintTheRecordsAndDaysOfTheirPeriod()
+        Dim frm As FormRecord = OpenRecord()
         Try
-            ' Daily report of the whole record with max/min, average and instant (the defaults).
+            ' Daily report from 03:05:00 (record 60) to the end, with max/min, average and instant (the defaults).
             Using ModalHelper.Handle(Of DlgReportPrint)(Sub(d)
                                                             d.TxtGrpTitle.Text = "DAILY"
+                                                            d.TimePick1.Value = RecordData.Base.AddSeconds(60)
                                                             d.OK_Button.PerformClick()
                                                         End Sub)
                 main.MenuFilePro.PerformClick()
             End Using
             Assert.Equal("/ 1", Preview().LblPageMax.Text)
             Dim page As String = Flat(PrintFromPreview(Preview(), New List(Of String)).Single())
-            ' Records 03:04:00..03:07:19: ch1 0..199 (average 99.5, stored as Short 100),
-            ' ch2 0.5..199.5; no record at 03:00:00, so no instant value.
-            Assert.Contains(" 03:00:00 199 0 100 199.5 0.5 100.0" & vbLf, page)
-            Assert.Contains(" Total 199 0 100 - 199.5 0.5 100.0 -", page)
+            ' Records 03:05:00..03:07:19: ch1 60..199 (average 129.5, stored as Short 130),
+            ' ch2 60.5..199.5; no record at 03:00:00, so no instant value.
+            Assert.Contains(" 03:00:00 199 60 130 199.5 60.5 130.0" & vbLf, page)
+            Assert.Contains(" Total 199 60 130 - 199.5 60.5 130.0 -", page)
             Assert.Contains(" 02:00:00" & vbLf, page)
             Assert.Contains("DAILY", page)
+
+            ' A period of one whole day (as the preview's option reopens it) prints the end date too.
+            frm.ReportedTim = frm.ReportstTim.AddDays(1)
+            frm.PrintReport(1, False)
+            Assert.Equal("/ 2", Preview().LblPageMax.Text)
+            Preview().Close()
+
+            ' Monthly from the start day 2023/12/02: the page to 2024/01/01 holds no record of 01/02.
+            frm.ReportType = 1
+            frm.ReportFormat = 1
+            frm.ReportstTim = New Date(2023, 12, 2)
+            frm.ReportedTim = RecordData.Base.AddSeconds(199)
+            frm.PrintReport(1, False)
+            Dim pages() As String = PrintFromPreview(Preview(), New List(Of String))
+            Assert.Equal(2, pages.Length)
+            Assert.DoesNotContain(" Total 199", Flat(pages(0)))
+            Assert.Contains(" Total 199 0 100 - 199.5 0.5 100.0 -", Flat(pages(1)))
         Finally
             CloseAll()
         End Try
