@@ -234,9 +234,7 @@ Public Class FormMain
     Private Sub MenuZoomDef_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuZoomDef.Click
         Dim frm As FormRecord = ActiveRecord()
         If frm Is Nothing Then Return
-        frm.zoomY = 1.0F
-        TscZoomY.SelectedIndex = 0
-        frm.ChangeZoom()
+        SetZoomY(0)
         frm.ChangeZoom(0)
         ZoomChecked(TsbZoomDot)
     End Sub

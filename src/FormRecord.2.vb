@@ -265,8 +265,12 @@ Partial Public Class FormRecord
             If SecMode Then DispSingData()
             ' Main records show page 2 (all events); rectyp 2 keeps no such page and shows the
             ' comment page. -1 first, so that Mono shows it also when it already holds index 0.
-            If fLink.rectyp = 2 Then TabEvt.SelectedIndex = -1
-            TabEvt.SelectedIndex = If(fLink.rectyp = 2, TabEvt.TabPages.IndexOf(TPageCmt), 2) '' 最初はコメントタブに見せる
+            If fLink.rectyp = 2 Then
+                TabEvt.SelectedIndex = -1
+                TabEvt.SelectedTab = TPageCmt
+            Else
+                TabEvt.SelectedIndex = 2 '' 最初はコメントタブに見せる
+            End If
             .PBar.Value = 7
             ''便宜上、Button初期押下でグラフ描画する
             RadioGrp(0).PerformClick()
