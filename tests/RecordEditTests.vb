@@ -29,6 +29,17 @@ Public Class RecordEditTests
         Return frm.DgvCmt.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)).ToArray()
     End Function
 
+    ''' <summary>Adds a comment at the cursor through the menu, DlgInputCmt answered with text (and channel ch when given).</summary>
+    Private Sub AddComment(ByVal text As String, Optional ByVal ch As Integer = -1)
+        Using ModalHelper.Handle(Of DlgInputCmt)(Sub(d)
+                                                      If ch >= 0 Then d.ComboCh.SelectedIndex = ch
+                                                      d.TextCmt.Text = text
+                                                      d.DialogResult = DialogResult.OK
+                                                  End Sub)
+            main.MenuCmtSet.PerformClick()
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         main.Close()
         Try
@@ -41,13 +52,7 @@ Public Class RecordEditTests
     Public Sub CommentIsAddedAtCursorListedMarkedAndDeleted()
         Dim frm As FormRecord = Open(RecordData.WriteMain(dir))
         frm.CurPos(0) = 50
-        Using ModalHelper.Handle(Of DlgInputCmt)(Sub(d)
-                                                      d.ComboCh.SelectedIndex = 1
-                                                      d.TextCmt.Text = "NEW"
-                                                      d.DialogResult = DialogResult.OK
-                                                  End Sub)
-            main.MenuCmtSet.PerformClick()
-        End Using
+        AddComment("NEW", 1)
         Assert.Equal({RecordData.CmtText(0), "NEW", RecordData.CmtText(1)}, CmtTexts(frm))
         Assert.Equal(2, CInt(frm.DgvCmt.Item(1, 1).Value))
         Assert.Equal(50, CInt(frm.DgvCmt.Item(3, 1).Value))
@@ -61,12 +66,7 @@ Public Class RecordEditTests
         Assert.Equal({RecordData.CmtText(0), RecordData.CmtText(1)}, CmtTexts(frm))
 
         ' Another comment at the same record, edited in the list, keeps the edit.
-        Using ModalHelper.Handle(Of DlgInputCmt)(Sub(d)
-                                                      d.TextCmt.Text = "NEW2"
-                                                      d.DialogResult = DialogResult.OK
-                                                  End Sub)
-            main.MenuCmtSet.PerformClick()
-        End Using
+        AddComment("NEW2")
         frm.DgvCmt.CurrentCell = frm.DgvCmt.Item(2, Array.IndexOf(CmtTexts(frm), "NEW2"))
         frm.DgvCmt.BeginEdit(True)
         frm.DgvCmt.EditingControl.Text = "EDITED"
@@ -180,12 +180,7 @@ Public Class RecordEditTests
         End Using
         Dim frm As FormRecord = Open(dm)
         frm.CurPos(0) = 30
-        Using ModalHelper.Handle(Of DlgInputCmt)(Sub(d)
-                                                      d.TextCmt.Text = "VALVE ""V2"", OPEN"
-                                                      d.DialogResult = DialogResult.OK
-                                                  End Sub)
-            main.MenuCmtSet.PerformClick()
-        End Using
+        AddComment("VALVE ""V2"", OPEN")
         Dim csv As String = Path.Combine(dir, "out.csv")
         frm.ConvDataToCSV(csv, 1, 0, frm.GetStEdTime(0), frm.GetStEdTime(1))   'MenuFileCsv の SaveFileDialog の先
 
