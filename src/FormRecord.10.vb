@@ -455,7 +455,7 @@ Partial Public Class FormRecord
 							'Type
 							CSVdata.Append(GetEvtCSV(1))
 							CSVdata.Append(brk)
-							CSVdata.Append("""" & GetMsgStr(EvtNo) & """")
+							CSVdata.Append("""" & Replace(GetMsgStr(EvtNo), """", """""") & """")
 						End If
 
 						CSVdata.AppendLine()

@@ -178,6 +178,7 @@ Partial Public Class FormRecord
                                 End If
                             Next
                             dgvrowCmt.Cells(3).Value = i
+                            dgvrowCmt.Tag = e
                         End With
                         dgvrowCmt.Height = 20
                         dgvrowCmt.Height = AutoScaleCalHeight(dgvrowCmt.Height, staticASFactor)

@@ -167,14 +167,9 @@ Partial Public Class FormRecord
     '編集したコメントを登録
     Private Sub DgvCmt_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles DgvCmt.CellEndEdit
         Dim dgv As DataGridView = CType(sender, DataGridView)
-        For i As Integer = 0 To fDispCmt.Length - 1
-            ' Column 3 holds the comment's ridx, which links the row back to a listed (flg 1)
-            ' comment in fDispCmt. Only the in-memory text changes here.
-            If fDispCmt(i).flg = 1 AndAlso fDispCmt(i).ridx = dgv.CurrentRow.Cells(3).Value Then
-                fDispCmt(i).dat = CStr(dgv.CurrentCell.Value)
-                Exit For
-            End If
-        Next
+        ' The row's Tag holds the index in fDispCmt of the comment it lists, so two comments on
+        ' one record stay apart. Only the in-memory text changes here.
+        fDispCmt(CInt(dgv.CurrentRow.Tag)).dat = CStr(dgv.CurrentCell.Value)
     End Sub
 
     '領域リサイズ後の再描画

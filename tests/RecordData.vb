@@ -39,7 +39,7 @@ Public Module RecordData
         New Evt With {.idx = 8, .typ = 0, .no = 1, .lv = 1, .sts = 0},
         New Evt With {.idx = PerFile + 5, .typ = 1, .no = 2}}
     ''' <summary>Texts of event messages 1 and 2 (stMainEvt.msg).</summary>
-    Public ReadOnly EvtMsgs() As String = {"PUMP START", "PUMP STOP"}
+    Public ReadOnly EvtMsgs() As String = {"PUMP ""P1"" START", "PUMP STOP"}
     ''' <summary>Comments: record index, channel and text; the first in T0001.dmc, the second in T0002.dmc.</summary>
     Public ReadOnly CmtIdx() As Integer = {10, PerFile + 20}
     Public ReadOnly CmtCh() As Integer = {1, 2}

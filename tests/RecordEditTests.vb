@@ -65,14 +65,15 @@ Public Class RecordEditTests
         End Using
         Assert.Equal({RecordData.CmtText(0), RecordData.CmtText(1)}, CmtTexts(frm))
 
-        ' Another comment at the same record, edited in the list, keeps the edit.
+        ' Two more comments at the same record: the one edited in the list keeps the edit.
         AddComment("NEW2")
-        frm.DgvCmt.CurrentCell = frm.DgvCmt.Item(2, Array.IndexOf(CmtTexts(frm), "NEW2"))
+        AddComment("NEW3", 1)
+        frm.DgvCmt.CurrentCell = frm.DgvCmt.Item(2, Array.IndexOf(CmtTexts(frm), "NEW3"))
         frm.DgvCmt.BeginEdit(True)
         frm.DgvCmt.EditingControl.Text = "EDITED"
         frm.DgvCmt.EndEdit()
         Dim listed = CType(Priv(frm, "fDispCmt"), Array).Cast(Of Object)().Where(Function(c) CInt(c.flg) = 1).Select(Function(c) CStr(c.dat))
-        Assert.Contains("EDITED", listed)
+        Assert.Equal({"NEW2", "EDITED"}, listed.Where(Function(t) t.StartsWith("NEW") OrElse t = "EDITED"))
     End Sub
 
     <Fact>
@@ -191,7 +192,7 @@ Public Class RecordEditTests
         Dim rows = trd.Where(Function(l) l.StartsWith("2024/")).ToArray()
         Assert.Equal(2 * RecordData.PerFile, rows.Length)
         Assert.Equal("2024/01/02,03:04:10,000,      10,    10.5,      20,      10,   99.90", rows(10))
-        Assert.Contains(File.ReadAllLines(Path.Combine(dir, "out_dme.csv"), enc), Function(l) l.EndsWith("""" & RecordData.EvtMsgs(0) & """"))
+        Assert.Contains(File.ReadAllLines(Path.Combine(dir, "out_dme.csv"), enc), Function(l) l.EndsWith(",""PUMP """"P1"""" START"""))
         Dim cmt() As String = File.ReadAllLines(Path.Combine(dir, "out_dmc.csv"), enc)
         Assert.Contains("2024/01/02,03:06:00.0,02,""" & RecordData.CmtText(1) & """", cmt)
         Assert.Equal("2024/01/02,03:04:30.0,01,""VALVE """"V2"""", OPEN""", cmt.Last())
