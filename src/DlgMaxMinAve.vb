@@ -247,7 +247,9 @@ Public Class DlgMaxMinAve
         DlgForm.Dispose()
 
         ' Only OK in the result dialog closes this one. Otherwise it stays open for new choices.
-        If DlgMaxMinAveP.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        Dim dlgRes As System.Windows.Forms.DialogResult = DlgMaxMinAveP.ShowDialog(Me)
+        DlgMaxMinAveP.Dispose()
+        If dlgRes = Windows.Forms.DialogResult.OK Then
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         End If
