@@ -357,7 +357,9 @@ Public Class DlgOption
         PicPreview.BackColor = BtnBG.BackColor
         ' A new bitmap of the current size is made on every call, so the preview follows the
         ' latest colours.
+        Dim oldImage As Image = pic2.Image
         pic2.Image = New Bitmap(pic2.Width, pic2.Height)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         g = Graphics.FromImage(pic2.Image)
 
         Try
