@@ -50,6 +50,7 @@ Public Class DlgRecoderResistor
             AddDgvRow()
         Catch ex As System.Exception
             MsgBoxEx(Me, ex.Message, MsgBoxStyle.Critical, "")
+            OK_Button.Enabled = False
         End Try
     End Sub
 
@@ -191,6 +192,7 @@ Public Class DlgRecoderResistor
             End Try
         Catch ex As System.Exception
             MsgBoxEx(Me, ex.Message, MsgBoxStyle.Critical, "")
+            Return
         End Try
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
