@@ -1128,6 +1128,7 @@ Public Class DlgSecurityList
         '読込中進捗バー表示
         dlgRead = New DlgReading()
         With dlgRead
+          Try
             .CancelMode = True
             .Owner = Me
             .PBar.Minimum = 0           'プログレスバー初期化
@@ -1796,6 +1797,11 @@ Public Class DlgSecurityList
             Threading.Thread.Sleep(500)
 
             dlgRead.Dispose()           '予期しないエラーfinally実行漏れの逆検知
+          Catch ex As Exception
+            MsgBoxEx(Me, ex.Message, MsgBoxStyle.Critical, "")
+          Finally
+            dlgRead.Dispose()
+          End Try
         End With
 
     End Sub
