@@ -62,7 +62,7 @@ Public Class DlgSecurityLog
 
     Private Sub DlgSecurityLog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Gives dat its slot array before ReadSecurityLogging sizes its loop on it. If reading
-        ' fails, this instance stays and is what the grid shows.
+        ' fails, this instance stays and the grid gets its columns but no rows.
         secLog = New FileFmtDef.stSecLog(0)
         Try
             '----------------------------------------------------------------------------
@@ -87,12 +87,16 @@ Public Class DlgSecurityLog
         '----------------------------------------------------------------------------
         '   ブラウズファイルのパスから該当セキュリティログファイルの読み込み読み込み
         '----------------------------------------------------------------------------
-        ReadSecurityLogging(fpath)
+        Dim readResult As Integer = ReadSecurityLogging(fpath)
 
         '----------------------------------------------------------------------------
         '   セキュリティログリストのイベントログ表示
         '----------------------------------------------------------------------------
-        dgvInitialize()
+        If readResult = 0 Then
+            dgvInitialize()
+        Else
+            Call dgvLogList_Initialize()
+        End If
 
         ' The list panel gets the form height minus 144 units scaled by staticASFactor.
         PnlList.Height = Me.Height - DlgAutoScaleCalHeight(144, Me, staticASFactor)
@@ -467,6 +471,7 @@ Public Class DlgSecurityLog
         Dim rect As Rectangle = e.MarginBounds
         Dim bmp As New Bitmap(rect.Width, rect.Height)
         e.Graphics.DrawImage(bmp, 0, 0)
+        bmp.Dispose()
 
         Dim g As Graphics = e.Graphics
         ' From here all coordinates are relative to the top-left corner of the margins, until the
@@ -536,6 +541,7 @@ Public Class DlgSecurityLog
             g.DrawString(dat, hdfont, Brushes.Black, hx, hy)
             hy += 20
 
+            hdfont.Dispose()
             hdfont = New System.Drawing.Font("ＭＳ ゴシック", 9, System.Drawing.FontStyle.Underline)
             g.DrawString(grpnam, hdfont, Brushes.Black, hx, hy)
 
@@ -640,6 +646,9 @@ Public Class DlgSecurityLog
             MsgBoxEx(Me, Err.Description, MsgBoxStyle.Critical, "")
         End Try
 
+        printFont.Dispose()
+        tmpFont.Dispose()
+        hdfont.Dispose()
         g.ResetTransform()
     End Sub
 #End Region
