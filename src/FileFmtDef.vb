@@ -363,7 +363,7 @@ Public Structure stSubHedSec
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=48), VBFixedArray(47)> _
         Dim dat() As stMngTrdFmt
         Sub New(ByVal n As Integer)
-            hed = New stHead
+            hed = New stHead(0)
             subhed = New stSubHedMng(0)
             ReDim dat(47)
             For i As Integer = 0 To dat.Length - 1
@@ -579,7 +579,7 @@ Public Structure stSubHedSec
         Dim dat() As stSecRec
         Dim crc As Int32
         Sub New(ByVal n As Integer)
-            hed = New stHead
+            hed = New stHead(0)
             subhed = New stSubHedSecLog(0)
             ReDim dat(999)
             For i As Integer = 0 To dat.Length - 1
