@@ -303,6 +303,9 @@ Partial Public Class FormRecord
 
         '---スケール目盛り ----------------------------------------------------------------
         If ScaleCnt = 0 Then
+            SCALE_PEN.Dispose()
+            blackbrush.Dispose()
+            TEXT_FONT.Dispose()
             Exit Sub
         End If
 
@@ -321,6 +324,7 @@ Partial Public Class FormRecord
                 g.FillRectangle(blackbrush, LP + OFF_X, OFF_Y - ADJ_Y, CH_WID, ADJ_Y)
                 g.DrawRectangle(SCALE_PEN, LP + OFF_X, OFF_Y - ADJ_Y, CH_WID, ADJ_Y)
                 '--- スケールヘッダー表示エリアへのCH_NO表示 ---
+                TEXT_FONT.Dispose()
                 TEXT_FONT = New Font("ＭＳ ゴシック", 9.75!, FontStyle.Bold)
                 blackbrush.Color = fLink.ch(wkCh).textcl
                 g.DrawString("CH" & (wkCh + 1).ToString("00"), TEXT_FONT, blackbrush, LP + 5 + OFF_X, OFF_Y - ADJ_Y + 1)
@@ -328,6 +332,7 @@ Partial Public Class FormRecord
                 '--- スケール目盛り表示エリアへのスケール値表示 ---
                 SCALE_PEN.Color = fLink.ch(wkCh).cl      'オシロのグラフラインのPEN属性を設定
 
+                TEXT_FONT.Dispose()
                 TEXT_FONT = New Font("ＭＳ ゴシック", 9.0!, FontStyle.Regular)
 
                 '--- 目盛の枠表示 ---
@@ -689,6 +694,7 @@ Partial Public Class FormRecord
                     If ch_no <> 0 Then
                         blackbrush.Color = fLink.ch(ch_no - 1).cl
                         g.FillRectangle(blackbrush, XP, YP, 72, G_HI)
+                        TEXT_FONT.Dispose()
                         TEXT_FONT = New Font("ＭＳ ゴシック", 9.75!, FontStyle.Bold)
                         blackbrush.Color = fLink.ch(ch_no - 1).textcl
                         g.DrawString(fLink.ch(ch_no - 1).tagno, TEXT_FONT, blackbrush, XP + 2, YP + 4)
@@ -711,6 +717,7 @@ Partial Public Class FormRecord
                                     wk_str = ChDatCnvDigi(fDispRec(CurPos(CurGrp)).dat(.ridx, 0), .dpt, fLink.ch(CInt(ch_no - 1)))
                                 End If
                                 wk_str &= " [" & .unit & "]"
+                                TEXT_FONT.Dispose()
                                 TEXT_FONT = New Font("ＭＳ ゴシック", 9.75!, FontStyle.Regular)
                                 g.DrawString(wk_str, TEXT_FONT, Brushes.Black, XP + 2, YP + 4)
                             End With
