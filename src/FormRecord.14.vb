@@ -257,6 +257,9 @@ Partial Public Class FormRecord
             If COL_SPAN < y Then
                 COL_SPAN = y
             End If
+            importG.Dispose()
+            img_ary.Dispose()
+            img_font.Dispose()
 
             If PrintDoc.DefaultPageSettings.Landscape = True Then
                 maxColSpn = RPT_COL_SID
@@ -294,6 +297,7 @@ Partial Public Class FormRecord
 
         If Not CType(Me.ParentForm, FormMain).previewMode Then SetPrintPageUnit(e.Graphics)
         rct = e.MarginBounds
+        If imgPrint IsNot Nothing Then imgPrint.Dispose()
         imgPrint = New Bitmap(rct.Width, rct.Height)
         e.Graphics.DrawImage(imgPrint, 0, 0)
         g = e.Graphics
