@@ -112,7 +112,7 @@ Partial Public Class FormRecord
     ''' number over the mode name.
     ''' </summary>
     Public Sub dgvInstValueAdd(ByRef dgv As DataGridView)
-        Const CH_OF_NONE As Integer = 0
+        Const CH_OF_NONE As Integer = -1
         Dim i, chno As Integer
         Dim sbuf, sHead As String
         sbuf = ""
