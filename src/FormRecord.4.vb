@@ -44,7 +44,11 @@ Partial Public Class FormRecord
         Dim g As Graphics
         '
         '   頻度描画しない場合は，メソッドを強制的に抜ける
-        If ScaleCnt = 0 Then Exit Sub
+        If ScaleCnt = 0 Then
+            Font.Dispose()
+            SclPen.Dispose()
+            Exit Sub
+        End If
         With PicScale
             '
             .SuspendLayout()
@@ -402,7 +406,7 @@ Partial Public Class FormRecord
                 ' Common scales draw a grid only when no individual scale is displayed.
                 For i = 0 To 11
                     If comscldat(CurGrp, i).sts = 1 Then
-                        ch = scaledat(CurGrp, i).ch - 1
+                        ch = comscldat(CurGrp, i).ch
                         rnglo = GetRangeLo(ch)
                         rnghi = GetRangeHi(ch, rnglo)
                         DrawGridY(g, ch, rnglo, rnghi, yh, xw, 0, 0)
