@@ -130,14 +130,16 @@ Partial Public Class FormRecord
                         stX = 5 + CH_WID * wky + 90 * wky
 
 
-                        g.FillRectangle(New SolidBrush(fLink.ch(k - 1).cl), stX, y2 - 3, CH_WID, 36)
+                        Using bgBrush As New SolidBrush(fLink.ch(k - 1).cl), txtBrush As New SolidBrush(fLink.ch(k - 1).textcl)
+                        g.FillRectangle(bgBrush, stX, y2 - 3, CH_WID, 36)
                         stY = stX + (CH_WID - g.MeasureString(printex, ft).Width) / 2
-                        g.DrawString(printex, ft, New SolidBrush(fLink.ch(k - 1).textcl), stY, y1)
+                        g.DrawString(printex, ft, txtBrush, stY, y1)
 
 
                         printex = "(" & fLink.ch(k - 1).unit & ")"
                         stY = stX + (CH_WID - g.MeasureString(printex, ft).Width) / 2
-                        g.DrawString(printex, ft, New SolidBrush(fLink.ch(k - 1).textcl), stY, y1 + 18)
+                        g.DrawString(printex, ft, txtBrush, stY, y1 + 18)
+                        End Using
                         g.DrawRectangle(Pens.Black, stX, y2 - 3, CH_WID, 36)
 
                         printex = fLink.ch(k - 1).tagno
@@ -471,11 +473,13 @@ Partial Public Class FormRecord
         End If
         g.DrawString(fname, ft, Brushes.Black, 0, 40)
         'グループ名の出力(フォント変更)
+        ft.Dispose()
         ft = New Font("ＭＳ ゴシック", 9, FontStyle.Underline)
         ' RadioGrp must have an element for CurGrp.
         g.DrawString(RadioGrp(CurGrp).Text, ft, Brushes.Black, 0, 60)
 
         ft.Dispose()
+        fts.Dispose()
     End Sub
     Private Sub DrawPicGraphForMaxMinAvePrint(ByRef g As Graphics, _
                                               ByVal OFF_X As Integer, _
