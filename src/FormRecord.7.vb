@@ -155,10 +155,10 @@ Partial Public Class FormRecord
     Private Sub DgvCmt_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
         Dim tb As DataGridViewTextBoxEditingControl = CType(sender, DataGridViewTextBoxEditingControl)
         Dim add As Integer = LenB(CStr(e.KeyChar))
-        ' The limit is 52 as measured by LenB, counting the pending key. Backspace and "." still
-        ' pass at the limit, so the text can be shortened.
+        ' The limit is 52 as measured by LenB, counting the pending key. Backspace still
+        ' passes at the limit, so the text can be shortened.
         If LenB(tb.Text) + add > 52 Then
-            If e.KeyChar <> ChrW(Keys.Back) And e.KeyChar <> "."c Then
+            If e.KeyChar <> ChrW(Keys.Back) Then
                 e.Handled = True
             End If
         End If
