@@ -515,6 +515,7 @@ Partial Public Class FormRecord
 
         Catch ex As Exception
             MsgBoxEx(Me, ex.Message, MsgBoxStyle.Exclamation)
+            Return
         Finally
             ' The file number is closed even when writing fails partway.
             FileClose(fileNo)
@@ -564,18 +565,18 @@ Partial Public Class FormRecord
             ' The file suffixes depend on the record type: _dmt, _dme, _dmc and _dms for File_Trd,
             ' and _dst, _dse, _dsc and _dss otherwise.
             If Me.fLink.rectyp = stDataRecType.eFilTyp.File_Trd Then
-                fn = fpath.Replace(".csv", "_dmt.csv")
+                fn = CsvSuffixPath(fpath, "_dmt")
             Else
-                fn = fpath.Replace(".csv", "_dst.csv")
+                fn = CsvSuffixPath(fpath, "_dst")
             End If
             stcnt = Me.OutputTrendCSV(fn, hed, rng, sttim, edtim)
             ' Each later export runs only when the previous one returned 0, so a nonzero result
             ' stops the rest of the chain.
             If stcnt = 0 Then
                 If Me.fLink.rectyp = stDataRecType.eFilTyp.File_Trd Then
-                    fn = fpath.Replace(".csv", "_dme.csv")
+                    fn = CsvSuffixPath(fpath, "_dme")
                 Else
-                    fn = fpath.Replace(".csv", "_dse.csv")
+                    fn = CsvSuffixPath(fpath, "_dse")
                 End If
                 stcnt = Me.OutputEventCSV(fn, sttim, edtim, rng)
                 ' Progress is set to fixed fractions after each step: 90%, then 95%, then the
@@ -585,9 +586,9 @@ Partial Public Class FormRecord
             End If
             If stcnt = 0 Then
                 If Me.fLink.rectyp = stDataRecType.eFilTyp.File_Trd Then
-                    fn = fpath.Replace(".csv", "_dmc.csv")
+                    fn = CsvSuffixPath(fpath, "_dmc")
                 Else
-                    fn = fpath.Replace(".csv", "_dsc.csv")
+                    fn = CsvSuffixPath(fpath, "_dsc")
                 End If
                 stcnt = Me.OutputCommentCSV(fn, sttim, edtim, rng)
                 Me.dlgRead.PBar.Value = CInt(Me.dlgRead.PBar.Maximum * 0.95)
@@ -596,9 +597,9 @@ Partial Public Class FormRecord
             ' The signature CSV is written only in security mode.
             If SecMode AndAlso stcnt = 0 Then
                 If Me.fLink.rectyp = stDataRecType.eFilTyp.File_Trd Then
-                    fn = fpath.Replace(".csv", "_dms.csv")
+                    fn = CsvSuffixPath(fpath, "_dms")
                 Else
-                    fn = fpath.Replace(".csv", "_dss.csv")
+                    fn = CsvSuffixPath(fpath, "_dss")
                 End If
                 stcnt = Me.OutputSingCSV(fn)
                 Me.dlgRead.PBar.Value = Me.dlgRead.PBar.Maximum
@@ -612,5 +613,11 @@ Partial Public Class FormRecord
         Me.dlgRead.Dispose()
 
     End Sub
+
+    ' CSVファイル名にサフィックスを付加
+    Private Shared Function CsvSuffixPath(ByVal fpath As String, ByVal sfx As String) As String
+        If String.Compare(Path.GetExtension(fpath), ".csv", StringComparison.OrdinalIgnoreCase) <> 0 Then Return fpath
+        Return fpath.Substring(0, fpath.Length - 4) & sfx & fpath.Substring(fpath.Length - 4)
+    End Function
 
 End Class
