@@ -36,6 +36,9 @@ Partial Public Class FormRecord
         If Dsp_Lo >= Dsp_Hi Then
             Dim msg As String = XmlModule.GetXmlMsg(PublicDefine.gCulture, "msg", 12)
             PublicModule.MsgBoxEx(Me, msg, MsgBoxStyle.Exclamation, "")
+            cb.Dispose()
+            pn.Dispose()
+            fn.Dispose()
             Exit Sub
         End If
 
@@ -175,6 +178,8 @@ Partial Public Class FormRecord
         If Dsp_Lo >= Dsp_Hi Then
             Dim msg As String = XmlModule.GetXmlMsg(PublicDefine.gCulture, "msg", 12)
             PublicModule.MsgBoxEx(Me, msg, MsgBoxStyle.Exclamation, "")
+            pn.Dispose()
+            fn.Dispose()
             Exit Sub
         End If
 
@@ -270,8 +275,8 @@ Partial Public Class FormRecord
             Catch ex As System.Exception
                 PublicModule.MsgBoxEx(Me, ex.Message, MsgBoxStyle.Critical, "")
             End Try
-            cb.Dispose()
         End If
+        cb.Dispose()
     End Sub
 
     Private Function GetStartPos(ByVal dcnt As Integer, ByVal barVal As Integer) As Integer
