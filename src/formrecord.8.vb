@@ -109,7 +109,7 @@ Partial Public Class FormRecord
                         s0 = LineInput(fn)
                         AA = s0.Split(comma)
                         .cidx = AA(0)
-                        If AA.Length >= 2 Then
+                        If AA.Length >= 3 Then
                             .recrngL = CShort(AA(1))
                             .recrngH = CShort(AA(2))
                         End If
@@ -376,9 +376,9 @@ Partial Public Class FormRecord
         Else
             hsiz = SizeOf(fMainTrd)
         End If
-        p = AllocHGlobal(SizeOf(GetType(stTrdRec)))
         rdr = New System.IO.FileStream(fpath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
         rdr.Seek(hsiz, SeekOrigin.Begin)
+        p = AllocHGlobal(SizeOf(GetType(stTrdRec)))
         Try
             loopcnt = RecCnt \ GRH_MRG
             loopcnt = Math.Max(1, loopcnt)
@@ -420,10 +420,11 @@ Partial Public Class FormRecord
             Next
         Catch exc As Exception
             MsgBoxEx(Me, exc.Message, MsgBoxStyle.Critical, "")
+            Return -1
         Finally
             rdr.Close()
+            FreeHGlobal(p)
         End Try
-        FreeHGlobal(p)
 
         Return 0
     End Function
