@@ -44,8 +44,8 @@ Public Class DlgSecuritySingSetting
     Private Sub TextMsg_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TextMsg.KeyPress
         Dim jlen As Integer = LenB(e.KeyChar)
         Dim msg As String = TextMsg.Text
-        ' A key is refused when the text would pass 52 by LenB; backspace and '.' always pass.
-        If (LenB(msg) + jlen > 52) And e.KeyChar <> Chr(8) And e.KeyChar <> CChar(".") Then
+        ' A key is refused when the text would pass 52 by LenB; backspace always passes.
+        If (LenB(msg) + jlen > 52) And e.KeyChar <> Chr(8) Then
             e.Handled = True
         End If
 
