@@ -53,7 +53,7 @@ Partial Public Class FormRecord
 
         AddHandler PrintDoc.PrintPage, AddressOf PrintSecLogDoc_PrintPage
 
-        ReadSecurityLogging(Path.GetDirectoryName(FilePath) & "\security_log.dat")
+        If ReadSecurityLogging(Path.GetDirectoryName(FilePath) & "\security_log.dat") = -1 Then Exit Sub
         ' Each print job resets the page state and starts at the newest record, eidx, counting
         ' down.
         SecLogStIdx = secLog.subhed.eidx
