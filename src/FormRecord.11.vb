@@ -471,11 +471,11 @@ Partial Public Class FormRecord
         Next
 
         If blnSclFlg = False Then
-            ' Otherwise every slot with a common scale draws a grid, using the channel of the same
-            ' slot in scaledat.
+            ' Otherwise every slot with a common scale draws a grid, using the channel of that
+            ' common scale.
             For k = 0 To 11
                 If comscldat(CurGrp, k).sts = 1 Then
-                    ch = scaledat(CurGrp, k).ch - 1
+                    ch = comscldat(CurGrp, k).ch
                     Dim RangeLo, RangeHi As Decimal
                     RangeLo = CDec(GetRangeLo(ch))                   ' レンジ下限値設定
                     RangeHi = CDec(GetRangeHi(ch, CInt(RangeLo)))    ' レンジ上限値設定

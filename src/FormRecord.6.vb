@@ -536,8 +536,7 @@ Partial Public Class FormRecord
         f_stop = False
         For i = 0 To 11
             ' Only the first slot with sts = 1 sets the grid. If there is none, every common-scale
-            ' slot with sts = 1 draws its own grid, using the channel stored in scaledat for that
-            ' slot.
+            ' slot with sts = 1 draws its own grid, using the channel of that common scale.
             If scaledat(CurGrp, i).sts = 1 Then
                 tmp = scaledat(CurGrp, i).ch - 1
                 scale_lo = GetScaleLo(tmp)
@@ -551,7 +550,7 @@ Partial Public Class FormRecord
         If f_stop = False Then  '追加2010/09/08　共通レンジも見る
             For i = 0 To 11
                 If comscldat(CurGrp, i).sts = 1 Then
-                    tmp = scaledat(CurGrp, i).ch - 1
+                    tmp = comscldat(CurGrp, i).ch
                     rangelo1 = CDec(GetRangeLo(tmp))
                     rangehi1 = CDec(GetRangeHi(tmp, rangelo1))
                     '0％の位置に線を描画
