@@ -608,7 +608,11 @@ Public Class FormRTtrend
         Dim pn As Pen = New Pen(Color.Black)
         Dim fnt As Font = New Font("ＭＳ ゴシック", 9)
 
-        If ScaleCnt = 0 Then Exit Sub
+        If ScaleCnt = 0 Then
+            fnt.Dispose()
+            pn.Dispose()
+            Exit Sub
+        End If
 
         With PicScale
             .SuspendLayout()
