@@ -91,9 +91,11 @@ Public Class RecordEditTests
         Assert.True(frm.DgvCmt.BeginEdit(True))
         Dim tb = CType(frm.DgvCmt.EditingControl, TextBox)
         tb.Text = New String("あ"c, 26)
-        Dim key As New KeyPressEventArgs("A"c)
-        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tb, {key})
-        Assert.True(key.Handled)
+        For Each c As Char In "A."
+            Dim key As New KeyPressEventArgs(c)
+            GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tb, {key})
+            Assert.True(key.Handled)
+        Next
         frm.DgvCmt.EndEdit()
         Assert.Equal(New String("あ"c, 26), CType(Priv(frm, "fDispCmt"), Array).Cast(Of Object)().Select(Function(c) c.GetType().GetField("dat").GetValue(c)).First(Function(s) s IsNot Nothing AndAlso s.ToString().StartsWith("あ")))
     End Sub
@@ -117,6 +119,12 @@ Public Class RecordEditTests
             frm.SetNewComment()
         End Using
         Dim dlk As String = Path.Combine(dir, "saved.dlk")
+        ' A save that fails leaves the form on the file it shows.
+        Dim shown As String = frm.FilePath
+        Using ModalHelper.Answer(DialogResult.OK)
+            frm.SaveLinkFile(Path.Combine(dir, "missing", "saved.dlk"))
+        End Using
+        Assert.Equal(shown, frm.FilePath)
         frm.SaveLinkFile(dlk)   'MenuFileSave の SaveFileDialog の先
 
         Dim frm2 As FormRecord
@@ -197,5 +205,8 @@ Public Class RecordEditTests
         Assert.Contains("2024/01/02,03:06:00.0,02,""" & RecordData.CmtText(1) & """", cmt)
         Assert.Equal("2024/01/02,03:04:30.0,01,""VALVE """"V2"""", OPEN""", cmt.Last())
         Assert.False(File.Exists(Path.Combine(dir, "out_dms.csv")))
+        ' An upper-case extension gets the suffixes too, so the files do not overwrite each other.
+        frm.ConvDataToCSV(Path.Combine(dir, "up.CSV"), 1, 0, frm.GetStEdTime(0), frm.GetStEdTime(1))
+        Assert.True(File.Exists(Path.Combine(dir, "up_dmt.CSV")) AndAlso File.Exists(Path.Combine(dir, "up_dmc.CSV")))
     End Sub
 End Class

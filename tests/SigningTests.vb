@@ -202,5 +202,21 @@ Public Class SigningTests
         Next
         Assert.Equal(Path.GetFullPath(dps), Path.GetFullPath(File.ReadAllText(opened).Trim()))
         Assert.Equal("/ 1", pages)
+
+        ' A log that cannot be read leaves the list empty: no entry is made up from blank data.
+        frm = OpenSecure()
+        File.Delete(Path.Combine(Path.GetDirectoryName(frm.FilePath), "security_log.dat"))
+        Dim count As Integer = -1
+        Using ModalHelper.Handle(Of DlgSecurityLog)(Sub(d)
+                                                        Dim read As Action = Sub()
+                                                                                 count = d.PnlList.Controls.OfType(Of DataGridView)().Single().Rows.Count
+                                                                                 d.SecLogClose_Button.PerformClick()
+                                                                             End Sub
+                                                        ' The message on the missing file comes while the dialog loads, before its list is made.
+                                                        If d.PnlList.Controls.Count = 0 Then AddHandler d.Shown, Sub() read() Else read()
+                                                    End Sub)
+            main.TsbSecLog.PerformClick()
+        End Using
+        Assert.Equal(0, count)
     End Sub
 End Class
