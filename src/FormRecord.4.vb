@@ -14,8 +14,6 @@ Imports Ex.SecViewer.PublicModule
 Partial Public Class FormRecord
     Inherits System.Windows.Forms.Form
 
-    '-bug No.109-----------------------------'
-
 #Region "ファイル読み込み"
     '----------------------------------------------------------------------
     '   スケール描画
@@ -35,7 +33,6 @@ Partial Public Class FormRecord
         Dim gscl As Integer
         Dim div As Single
         Dim yphi As Single
-        '-add No.117-----------------------------'
         Dim ypb As Single
         Dim yph As Single
         '
@@ -65,7 +62,6 @@ Partial Public Class FormRecord
                         ' lines fall at x 175, 115 and 55, and each column's labels start at
                         ' (ScaleCnt - 1 - j) times the width, plus 1.
                         xp = (ScaleCnt - j) * AutoScaleCalWidth(CH_WID, staticASFactor) - 5
-                        '-mod No.118(revision1.13)-----------------------------'
                         xpb = xp
                         '
                         ypb = 10
@@ -157,7 +153,6 @@ Partial Public Class FormRecord
                             ypb = 15
                             SclPen.Color = Color.Black
                             xp = (ScaleCnt - j) * CH_WID - 5
-                            '-mod No.118(revision1.13)-----------------------------'
                             xpb = xp
                             '
                             ypb = 10
@@ -250,7 +245,6 @@ Partial Public Class FormRecord
         Dim gtime As Graphics
         Dim gicon As Graphics
         Dim GrhPen As New Pen(Color.Black)
-        '-mod No.121(revision1.16)-----------------------------'
         Dim bmpCur As New Bitmap(My.Resources.ResImage.ImgCur3)
         Dim bmpAlm As New Bitmap(My.Resources.ResImage.ImgAlm)
         '
@@ -263,18 +257,15 @@ Partial Public Class FormRecord
         '
         Dim icon_idx As Integer
 
-        '-add No.107-----------------------------'
         Dim minval As Integer
         Dim maxval As Integer
         Dim xw As Integer
         Dim yh As Integer
-        '-add No.110-----------------------------'
         Dim pos As Single
 
         Dim evtcnt As Integer
         Dim tbuf() As String
         Dim wbuf As Integer
-        '-add No.113(revision1.10)-----------------------------'
         Dim CmtTime As String
         '
         '   アイコンインフォの領域確保
@@ -358,7 +349,6 @@ Partial Public Class FormRecord
                     EdIdx = GetEndPos(StIdx, RecDots)
                 End If
             End If
-            '-add No.102(revision1.9)-----------------------------'
             yh = g.VisibleClipBounds.Height
             xw = g.VisibleClipBounds.Width
             '
@@ -431,7 +421,6 @@ Partial Public Class FormRecord
                     End If
                 End If
             Next i
-            '-mod No.118(revision1.13)-----------------------------'
             DrawGraphAlmZone(gicon, StIdx, EdIdx, RecDots, yh, xw, tmp, 0, gicon.VisibleClipBounds.Height - 2)
             '
             '   イベント描画
@@ -446,7 +435,6 @@ Partial Public Class FormRecord
                         '20130523 アラーム色変更
                         GrhPen.Color = COLOR_A
                         '
-                        '-mod No.115(revision1.12)-----------------------------'
                         idx = CInt(DgvAll.Item(3, i).Value)
                         ' Column 3 holds the record index. Markers outside StIdx to EdIdx are
                         ' skipped and take no icoInf slot.
@@ -468,7 +456,6 @@ Partial Public Class FormRecord
                                 .h = bmpAlm.Height
                                 .buf = DgvAll.Item(0, i).Value & ControlChars.Cr & DgvAll.Item(2, i).Value
                             End With
-                            '-mod No.119(revision1.15)-----------------------------'
                             icon_idx = icon_idx + 1
                             '
                         End If
@@ -478,7 +465,6 @@ Partial Public Class FormRecord
                         '20130523 イベント色変更
                         GrhPen.Color = COLOR_M
                         '
-                        '-mod No.115(revision1.12)-----------------------------'
                         idx = CInt(DgvAll.Item(3, i).Value)
                         '
                         If StIdx <= idx And idx <= EdIdx Then
@@ -495,13 +481,11 @@ Partial Public Class FormRecord
                                 .h = bmpMsg.Height
                                 .buf = DgvAll.Item(0, i).Value & ControlChars.Cr & DgvAll.Item(1, i).Value & ControlChars.Cr & DgvAll.Item(2, i).Value
                             End With
-                            '-mod No.119(revision1.15)-----------------------------'
                             icon_idx = icon_idx + 1
                         End If
                     End If
                 End If
             Next i
-            '-add No.15(revision1.11)-----------------------------'
             '   コメント描画
             If dspCmt = True And Not fDispCmt Is Nothing Then
                 '20130523 コメント色変更
@@ -545,7 +529,6 @@ Partial Public Class FormRecord
             ' In standard mode one record is one pixel, so when the records end before the right
             ' edge the cursor is only drawn up to the last record.
             xp = (CurPos(CurGrp) - StIdx) * tmp
-            '-mod No.116(revision1.14)-----------------------------'
             If zoomX = 0 And xw > (EdIdx - StIdx) Then
                 wbuf = EdIdx - StIdx
             Else
@@ -564,7 +547,6 @@ Partial Public Class FormRecord
                 '
             End If
             '
-            '-mod No.15(revision1.11)-----------------------------'
             ReDim Preserve icoInf(icon_idx - 1)
             PicTime.ResumeLayout()
             PicIcon.ResumeLayout()
@@ -581,20 +563,17 @@ Partial Public Class FormRecord
         End Try
         '
         '   リソース解放
-        '-mod No.119(revision1.15)-----------------------------'
         bmpCur.Dispose()
         bmpAlm.Dispose()
         bmpMsg.Dispose()
         bmpCmt.Dispose()
         GrhPen.Dispose()
         g.Dispose()
-        '-add No.113(revision1.11)-----------------------------'
         gicon.Dispose()
         gtime.Dispose()
         '
     End Sub
 
-    '-mod No.107-----------------------------'
     Private Sub DrawGraphTime(ByVal g As Graphics, ByVal gtime As Graphics, ByVal st As Integer, ByVal ed As Integer, ByVal dcnt As Integer)
         Dim i As Integer
         Dim j As Integer
@@ -608,7 +587,6 @@ Partial Public Class FormRecord
         Dim GrhPen As New Pen(OPT_GRID_CL)
         Dim Font As New Font("ＭＳ ゴシック", 9)
         Dim dbuf As DateTime
-        '-add No.117-----------------------------'
         Dim yh As Integer
         Dim xw As Integer
         Dim tsize As Integer
@@ -618,7 +596,6 @@ Partial Public Class FormRecord
         yh = g.VisibleClipBounds.Height
         xw = g.VisibleClipBounds.Width
         '
-        '-mod No.114(revision1.11)-----------------------------'
         '20130519 日時表示
         If fLink.reccyc = 1 Then
             ' Width of one time label, wider when reccyc 1 adds milliseconds. It sets the label
@@ -695,7 +672,6 @@ Partial Public Class FormRecord
                     cnt1 = DateDiff(dInterval(i), stime, etime)
                     cnt1 = cnt1 \ span
                     '
-                    '-mod No.114(revision1.11)-----------------------------'
                     If cnt1 > 0 Then
                         '
                         j = 0
