@@ -617,8 +617,8 @@ Partial Public Class FormRecord
                     Me.SplitContainer2.Orientation = Orientation.Horizontal
                     ' Splitter distances come from the current form size, so a 900 pixel high form
                     ' puts this splitter at 450.
-                    Me.SplitContainer1.SplitterDistance = CInt(CInt(Me.Height) / 2)
-                    Me.SplitContainer2.SplitterDistance = CInt(CInt(Me.Height) / 4)
+                    Me.SplitContainer1.SplitterDistance = CInt(Me.Height / 2)
+                    Me.SplitContainer2.SplitterDistance = CInt(Me.Height / 4)
                 Case 2
                     Me.SplitContainer2.Panel2Collapsed = True
                     Me.SplitContainer4.Panel2.Controls.Add(Me.SplitEvt)
@@ -629,8 +629,8 @@ Partial Public Class FormRecord
 
                     Me.SplitContainer1.Orientation = Orientation.Horizontal
 
-                    Me.SplitContainer1.SplitterDistance = CInt(CInt(Me.Height) * 2 / 3)
-                    Me.SplitContainer4.SplitterDistance = CInt(CInt(Me.Width) / 2)
+                    Me.SplitContainer1.SplitterDistance = CInt(Me.Height * 2 / 3)
+                    Me.SplitContainer4.SplitterDistance = CInt(Me.Width / 2)
                 Case 3
                     Me.SplitContainer4.Panel2Collapsed = True
                     Me.SplitContainer1.Panel2Collapsed = False
@@ -641,8 +641,8 @@ Partial Public Class FormRecord
                     Me.SplitContainer1.Orientation = Orientation.Vertical
                     Me.SplitContainer2.Orientation = Orientation.Vertical
 
-                    Me.SplitContainer1.SplitterDistance = CInt(CInt(Me.Width) / 2)
-                    Me.SplitContainer2.SplitterDistance = CInt(CInt(Me.Width) / 4)
+                    Me.SplitContainer1.SplitterDistance = CInt(Me.Width / 2)
+                    Me.SplitContainer2.SplitterDistance = CInt(Me.Width / 4)
                 Case 4
                     Me.SplitContainer4.Panel2Collapsed = True
                     Me.SplitContainer1.Panel2Collapsed = False
@@ -653,8 +653,8 @@ Partial Public Class FormRecord
                     Me.SplitContainer1.Orientation = Orientation.Horizontal
                     Me.SplitContainer2.Orientation = Orientation.Vertical
 
-                    Me.SplitContainer1.SplitterDistance = CInt(CInt(Me.Height) * 2 / 3)
-                    Me.SplitContainer2.SplitterDistance = CInt(CInt(Me.Width) / 2)
+                    Me.SplitContainer1.SplitterDistance = CInt(Me.Height * 2 / 3)
+                    Me.SplitContainer2.SplitterDistance = CInt(Me.Width / 2)
                 Case 5
                     Me.SplitContainer4.Panel2Collapsed = True
                     Me.SplitContainer1.Panel2Collapsed = False
@@ -665,8 +665,8 @@ Partial Public Class FormRecord
                     Me.SplitContainer1.Orientation = Orientation.Vertical
                     Me.SplitContainer2.Orientation = Orientation.Horizontal
 
-                    Me.SplitContainer1.SplitterDistance = CInt(CInt(Me.Width) * 2 / 3)
-                    Me.SplitContainer2.SplitterDistance = CInt(CInt(Me.Height) / 2)
+                    Me.SplitContainer1.SplitterDistance = CInt(Me.Width * 2 / 3)
+                    Me.SplitContainer2.SplitterDistance = CInt(Me.Height / 2)
             End Select
             ' With both panels hidden, both containers that may hold them are collapsed whatever
             ' the layout. An unknown layout number runs only this step.
