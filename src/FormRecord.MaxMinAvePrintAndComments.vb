@@ -131,14 +131,14 @@ Partial Public Class FormRecord
 
 
                         Using bgBrush As New SolidBrush(fLink.ch(k - 1).cl), txtBrush As New SolidBrush(fLink.ch(k - 1).textcl)
-                        g.FillRectangle(bgBrush, stX, y2 - 3, CH_WID, 36)
-                        stY = stX + (CH_WID - g.MeasureString(printex, ft).Width) / 2
-                        g.DrawString(printex, ft, txtBrush, stY, y1)
+                            g.FillRectangle(bgBrush, stX, y2 - 3, CH_WID, 36)
+                            stY = stX + (CH_WID - g.MeasureString(printex, ft).Width) / 2
+                            g.DrawString(printex, ft, txtBrush, stY, y1)
 
 
-                        printex = "(" & fLink.ch(k - 1).unit & ")"
-                        stY = stX + (CH_WID - g.MeasureString(printex, ft).Width) / 2
-                        g.DrawString(printex, ft, txtBrush, stY, y1 + 18)
+                            printex = "(" & fLink.ch(k - 1).unit & ")"
+                            stY = stX + (CH_WID - g.MeasureString(printex, ft).Width) / 2
+                            g.DrawString(printex, ft, txtBrush, stY, y1 + 18)
                         End Using
                         g.DrawRectangle(Pens.Black, stX, y2 - 3, CH_WID, 36)
 
