@@ -80,8 +80,9 @@ Partial Public Class FormRecord
                 secsum += 1
             End If
         Next
-        ' Pages down: for example, 50 records in range at 20 rows per page gives 3.
-        line = CInt(Math.Ceiling(secsum / hstep))
+        ' Pages down: for example, 50 records in range at 20 rows per page gives 3. When no row
+        ' fits (hstep 0), line stays 1.
+        If hstep > 0 Then line = CInt(Math.Ceiling(secsum / hstep))
 
         ' Pages run across the columns first. With cstep 3, pages 1 to 3 form the first row block
         ' and page 4 starts the next.

@@ -206,9 +206,8 @@ Partial Public Class FormRecord
                 ss = ss + 1
             End If
         Next
-        ' rowNum is 0 when there are no records or no row fits. The division is then not finite
-        ' and CInt throws OverflowException.
-        y = CInt(System.Math.Ceiling(ss / rowNum))
+        ' rowNum is 0 when there are no records or no row fits; y then stays 1.
+        If rowNum > 0 Then y = CInt(System.Math.Ceiling(ss / rowNum))
 
         Return c * y
 

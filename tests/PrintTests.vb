@@ -142,6 +142,16 @@ Public Class PrintTests
                     Assert.Equal(If(c = 0, CStr(i), i & ".5"), rows(i - 60).Groups(2).Value)
                 Next
             Next
+            ' Margins that leave no room for a row: one row block of pages, and the preview opens.
+            Dim oldMargins As Printing.Margins = PublicDefine.wkPageSet.Margins
+            PublicDefine.wkPageSet.Margins = New Printing.Margins(100, 100, 480, 480)
+            Try
+                Assert.Equal(2, frm.checkInstPages(New Printing.PrintDocument(), RecordData.Base, RecordData.Base.AddSeconds(199)))
+                frm.PrintInstant(1, False)
+                Assert.Equal("/ 2", Preview().LblPageMax.Text)
+            Finally
+                PublicDefine.wkPageSet.Margins = oldMargins
+            End Try
         Finally
             CloseAll()
         End Try
