@@ -190,6 +190,9 @@ Partial Public Class FormRecord
             If COL_SPAN < mx Then
                 COL_SPAN = mx
             End If
+            g.Dispose()
+            bitMP.Dispose()
+            Font_B.Dispose()
 
             ' For example, COL_SPAN 20 with columnNum 5 gives 20 * 6 + 40 * 5 = 320 pixels.
             Dim w As Integer = COL_SPAN * 6 + (COL_SPAN * 2) * columnNum
