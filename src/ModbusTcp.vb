@@ -298,8 +298,8 @@ Module ModbusTcp
     ''' <summary>
     ''' Reads a reply from ns, repeating while more data is already waiting. A read of zero bytes
     ''' means the peer closed the connection, so a message is shown on frm and reading stops.
-    ''' Exceptions are caught and dropped. The value returned is always the 255-byte buffer sized to
-    ''' stModbusAns.
+    ''' The value returned is the 255-byte buffer sized to stModbusAns, or Nothing when reading
+    ''' throws.
     ''' </summary>
     Public Function RcvModbusAns(ByVal ns As NetworkStream, ByVal frm As Form) As Byte()
         Dim tl As Integer = 0
@@ -321,7 +321,7 @@ Module ModbusTcp
             Loop While ns.DataAvailable AndAlso tl < buf.Length
 
         Catch ex As Exception
-
+            buf = Nothing
         Finally
             ms.Close()                                  '閉じる
         End Try

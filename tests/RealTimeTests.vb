@@ -139,6 +139,9 @@ Public Class RealTimeTests
             Dim ns As NetworkStream = cl.GetStream()
             ns.Write(New Byte(11) {}, 0, 12)
             Assert.Equal(reply, ModbusTcp.RcvModbusAns(ns, Nothing).Take(11).ToArray())
+            ' A read that throws gives no reply, which callers count as a failure.
+            ns.Close()
+            Assert.Null(ModbusTcp.RcvModbusAns(ns, Nothing))
         End Using
         srv.Wait()
         lsn.Stop()
