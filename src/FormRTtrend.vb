@@ -1034,7 +1034,7 @@ Public Class FormRTtrend
                 ' with the bar. Value = Maximum gives rngL; Value 0 gives rngL + range * (1 -
                 ' zoomY). E.g. range 0..1000, zoomY 0.5, Maximum 10 and Value 5 give 250, and
                 ' GetRangeHi then gives 750.
-                ret = CInt(.rngL + CShort(.rngH - .rngL) * (1 - zoomY) / SBarY.Maximum * (SBarY.Maximum - SBarY.Value))
+                ret = CInt(.rngL + (.rngH - .rngL) * (1 - zoomY) / SBarY.Maximum * (SBarY.Maximum - SBarY.Value))
             End If
         End With
 
@@ -1067,7 +1067,7 @@ Public Class FormRTtrend
                 End If
             Else
                 If .burnout < 129 Then
-                    ret = CInt(.rngL + CShort(.rngH - .rngL) * (1 - zoomY) / SBarY.Maximum * (SBarY.Maximum - SBarY.Value))
+                    ret = CInt(.rngL + (.rngH - .rngL) * (1 - zoomY) / SBarY.Maximum * (SBarY.Maximum - SBarY.Value))
                 Else
                     Dim ly As Integer
                     Dim hy As Integer
